@@ -298,11 +298,6 @@ Public Class ClassFARQSHP
                     VLN = LineInput(3)
                 End While
                 .CreateShape()
-                ' The line read here is replaced at the top of the outer loop, so the line after
-                ' each "**" is skipped.
-                If Not EOF(3) Then
-                    VLN = LineInput(3)
-                End If
             End While
         End With
         ' ENDOF LOOP DE LEITURA
