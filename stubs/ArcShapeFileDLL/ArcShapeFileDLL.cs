@@ -8,6 +8,8 @@
 // Writing (OpenShape ... shpAddNew): a new file; each CreateShape adds one record made of the
 // vertices added since the previous one (as one part) and the field values set, and writes the
 // files again, so that they are complete after every CreateShape.
+// Polygon rings are stored clockwise, as the format keeps outer rings: NetTopologySuite writes a
+// ring given the other way round in reverse order.
 using System;
 using System.Collections;
 using System.Collections.Generic;
