@@ -100,7 +100,7 @@ Public Class ClassFCDATUM
         ARQR = argVaR1.Value
         ANGBORDA = argVaR2.Value
 
-        Dim MYIMG As String = IO.Path.GetDirectoryName(ARQR) & "\" & "myimg.jpg"
+        Dim MYIMG As String = IO.Path.Combine(IO.Path.GetDirectoryName(ARQR), "myimg.jpg")
 
         Dim img1 As System.Drawing.Image = New Bitmap(ARQR)
 
@@ -553,8 +553,8 @@ Public Class ClassFCDATUM
         MsgBox("AR4 = " & LON1GMS1.ToString("F0"))
         MsgBox("AS4 = " & LON1GMS2.ToString("F4"))
 
-        VVLONDEC = 123456.789
-        VVLATDEC = 123456.789
+        VVLONDEC = XLONDEC
+        VVLATDEC = XLATDEC
     End Sub
 
     '--- UTM - GEO-----------------------------------------------------------------
@@ -1903,7 +1903,7 @@ Public Class ClassFCDATUM
         H2 = H1
         LAT2GR = LAT2 * 180 / Math.PI
         LON2GR = LON2 * 180 / Math.PI
-        ALT2 = Z2
+        ALT2 = H2
     End Sub
 
     ''' <summary>
@@ -2290,9 +2290,9 @@ Public Class ClassFCDATUM
         AngGMS *= SINAL
         W = AngGMS
         G = Fix(W)
-        ' Rounding to 14 places before Fix keeps a minutes value that lands just below a whole
+        ' Rounding to 10 places before Fix keeps a minutes value that lands just below a whole
         ' number, such as 29.99999999999999, from losing a minute.
-        W = Math.Round((W - G) * 100, 14)
+        W = Math.Round((W - G) * 100, 10)
         M = Fix(W)
         S = (W - M) * 100
         ANGDEC = (G + M / 60 + S / 3600) * SINAL
