@@ -6,9 +6,9 @@ Module ModXSGL
     Public XNCDA As Integer
     Public XCells13 As Double
     Public XCells15 As Integer
-    Public XCellsI2(9999) As Double
-    Public XCellsI4(9999) As Double
-    Public XCellsI6(9999) As Double
+    Public XCellsI2(9999) As String
+    Public XCellsI4(9999) As String
+    Public XCellsI6(9999) As String
     Public XCellsI16(9999) As Double
     Public XCellsI17(9999) As Double
     Public XCellsI18(9999) As Double
