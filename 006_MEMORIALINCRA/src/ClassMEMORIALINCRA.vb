@@ -7,8 +7,9 @@ Public Class ClassMEMORIALINCRA
     <Teigha.Runtime.CommandMethod("MEMORIALINCRA")> _
     Public Sub MEMORIALINCRA()
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey(MEMREG).Close()
-        Dim F As New FormMEMORIAL
-        F.ShowDialog()
+        Using F As New FormMEMORIAL
+            F.ShowDialog()
+        End Using
     End Sub
 
 End Class

@@ -47,6 +47,8 @@ Partial Public Class FormMEMORIAL
                 X21 = LineInput(2) : X22 = LineInput(2) : X23 = LineInput(2) : X24 = LineInput(2) : X25 = LineInput(2) : X26 = LineInput(2) : X27 = LineInput(2) : X28 = LineInput(2) : X29 = LineInput(2) : X30 = LineInput(2) : X31 = LineInput(2) : X32 = LineInput(2) : X33 = LineInput(2) : X34 = LineInput(2) : X35 = LineInput(2) : X36 = LineInput(2) : X37 = LineInput(2) : X38 = LineInput(2) : X39 = LineInput(2)
 
                 XVERTICE(I) = Mid(X21, 4) : XPONTO(I) = Mid(X22, 4) : XDISTANCIA(I) = Mid(X23, 4, 17) : XRAIO(I) = Mid(X23, 21) : XAZIMUTE(I) = Mid(X24, 4) : XCOORDX(I) = Mid(X25, 4) : XCOORDY(I) = Mid(X26, 4) : XSITUACAO(I) = Mid(X27, 4) : XCONFRONTA(I) = Mid(X28, 4) : XFESCALA(I) = Mid(X29, 4) : XLATITUDE(I) = Mid(X30, 4) : XLONGITUDE(I) = Mid(X31, 4) : XCOORDZ(I) = Mid(X32, 4) : XSGX(I) = Mid(X33, 4) : XSGY(I) = Mid(X34, 4) : XSGZ(I) = Mid(X35, 4)
+                ' Campos que esta disposição não traz ficam vazios (o registro não grava Nothing).
+                XCOMP(I) = "" : XLATDEC(I) = "" : XLONDEC(I) = "" : XCOORDTLX(I) = "" : XCOORDTLY(I) = "" : XCOORDTLZ(I) = "" : XDISTUTM(I) = "" : XDISTTL(I) = "" : XAZMUTM(I) = "" : XAZMTL(I) = "" : XMETPOS(I) = "" : XTIPLIM(I) = "" : XCNS(I) = "" : XMATR(I) = ""
             Next
             ' Errors while refreshing the point list are ignored, so the area, datum and engineer
             ' fields below are still read.
@@ -71,7 +73,7 @@ Partial Public Class FormMEMORIAL
 
         ' Each code must be a valid index into its list, or this throws after the whole file has
         ' already been read.
-        ComboBox11.Text = XLNCDA(NCDA) : ComboBox12.Text = XLNCDD(NCDD) : ComboBox13.Text = XLNCDC(NCDC) : ComboBox14.Text = XLNCDG(NCDG) : ComboBox15.Text = XLNCDS(NCDS)
+        ComboBox11.Text = XLNCDA(NCDA + 1) : ComboBox12.Text = XLNCDD(NCDD) : ComboBox13.Text = XLNCDC(NCDC) : ComboBox14.Text = XLNCDG(NCDG) : ComboBox15.Text = XLNCDS(NCDS)
 
     End Sub
     ''' <summary>
@@ -102,6 +104,8 @@ Partial Public Class FormMEMORIAL
                 X21 = LineInput(2) : X22 = LineInput(2) : X23 = LineInput(2) : X24 = LineInput(2) : X25 = LineInput(2) : X26 = LineInput(2) : X27 = LineInput(2) : X28 = LineInput(2) : X29 = LineInput(2) : X30 = LineInput(2) : X31 = LineInput(2)
 
                 XVERTICE(I) = Mid(X21, 4) : XPONTO(I) = Mid(X22, 4) : XDISTANCIA(I) = Mid(X23, 4, 17) : XRAIO(I) = Mid(X23, 21) : XAZIMUTE(I) = Mid(X24, 4) : XCOORDX(I) = Mid(X25, 4) : XCOORDY(I) = Mid(X26, 4) : XSITUACAO(I) = Mid(X27, 4) : XCONFRONTA(I) = Mid(X28, 4) : XFESCALA(I) = Mid(X29, 4) : XLATITUDE(I) = Mid(X30, 4) : XLONGITUDE(I) = Mid(X31, 4)
+                ' Campos que esta disposição não traz ficam vazios (o registro não grava Nothing).
+                XCOORDZ(I) = "" : XSGX(I) = "" : XSGY(I) = "" : XSGZ(I) = "" : XCOMP(I) = "" : XLATDEC(I) = "" : XLONDEC(I) = "" : XCOORDTLX(I) = "" : XCOORDTLY(I) = "" : XCOORDTLZ(I) = "" : XDISTUTM(I) = "" : XDISTTL(I) = "" : XAZMUTM(I) = "" : XAZMTL(I) = "" : XMETPOS(I) = "" : XTIPLIM(I) = "" : XCNS(I) = "" : XMATR(I) = ""
             Next
 
             Try
@@ -195,7 +199,7 @@ Partial Public Class FormMEMORIAL
         End If
         ComboBox7.Text = XLDATUM(IDATUM) : XDATUM = XLDATUM(IDATUM)
 
-        ComboBox11.Text = XLNCDA(NCDA) : ComboBox12.Text = XLNCDD(NCDD) : ComboBox13.Text = XLNCDC(NCDC) : ComboBox14.Text = XLNCDG(NCDG) : ComboBox15.Text = XLNCDS(NCDS)
+        ComboBox11.Text = XLNCDA(NCDA + 1) : ComboBox12.Text = XLNCDD(NCDD) : ComboBox13.Text = XLNCDC(NCDC) : ComboBox14.Text = XLNCDG(NCDG) : ComboBox15.Text = XLNCDS(NCDS)
 
     End Sub
 End Class
