@@ -62,7 +62,8 @@ Public Class PARCELASIGEFTests
     ''' <summary>
     ''' Calls the Lisp function on a UI thread and runs script on its dialog; gives (XRETCOD, XCODIGO).
     ''' The script is posted to the dialog's message loop, so that the message boxes its clicks open
-    ''' are closed by Dialogs (whose timer does not tick again while it runs a script).
+    ''' are closed by Dialogs (whose timer does not tick again while it runs a script). The script
+    ''' must close the dialog.
     ''' </summary>
     Private Shared Function Chamar(csv As Boolean, script As Action(Of Form)) As Tuple(Of Integer, String)
         Dim r As ResultBuffer = Nothing
@@ -72,6 +73,7 @@ Public Class PARCELASIGEFTests
             Sub(f) f.BeginInvoke(Sub()
                                      Try
                                          script(f)
+                                         If f.Visible Then Throw New Exception("the dialog stayed open")
                                      Catch ex As Exception
                                          falha = ex
                                          f.Close()
