@@ -48,6 +48,7 @@ Public Module Module1
     Public XIDVE As String
     Public XIDI As String
     Public XIDEV As String
+    Public SKEY As String, RKEY As Microsoft.Win32.RegistryKey
     Public VTOTD As String
     Public VNDATA As String
     Public VUDATA As String
