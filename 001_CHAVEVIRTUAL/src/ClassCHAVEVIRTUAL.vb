@@ -1,6 +1,8 @@
 Public Class ClassCHAVEVIRTUAL
     <CommandMethod("CHAVEVIRTUAL")>
     Public Sub CHAVEVIRTUAL()
-        Call New FormCHAVEVIRTUAL().ShowDialog()
+        Using F As New FormCHAVEVIRTUAL
+            F.ShowDialog()
+        End Using
     End Sub
 End Class

@@ -3,6 +3,8 @@ Public Class ClassCHAVEVIRTUAL
     Public Sub CHAVEVIRTUAL()
         XIVE = Registry.GetValue("HKEY_CURRENT_USER\Software\Valnero", "IVE", "")
         XIDI = Registry.GetValue("HKEY_CURRENT_USER\Software\Valnero", "IDI", "")
-        Call New FormCHAVEVIRTUAL().ShowDialog()
+        Using F As New FormCHAVEVIRTUAL
+            F.ShowDialog()
+        End Using
     End Sub
 End Class

@@ -33,12 +33,16 @@ Public Module Dialogs
                                     f.DialogResult = Answer
                                 End If
                             ElseIf f.Visible AndAlso seen.Add(f) AndAlso script IsNot Nothing Then
-                                Try
-                                    script(f)
-                                Catch ex As Exception
-                                    failure = ex
-                                    f.Close()
-                                End Try
+                                ' Posted, not run inside this tick: Mono fires no tick while one
+                                ' runs, so a message box that the script opens would never close.
+                                f.BeginInvoke(Sub()
+                                                  Try
+                                                      script(f)
+                                                  Catch ex As Exception
+                                                      failure = ex
+                                                      f.Close()
+                                                  End Try
+                                              End Sub)
                             End If
                         Next
                     End Sub
