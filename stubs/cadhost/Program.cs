@@ -20,11 +20,6 @@ static class Program
     [STAThread]
     static int Main(string[] args)
     {
-        // As NETLOAD loads a plug-in from its folder, the plug-in's own references are found beside it
-        // (by name: a resource reader named with an older version is served by the one shipped there).
-        AppDomain.CurrentDomain.AssemblyResolve += (s, e) => args
-            .Select(p => System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(p)), new AssemblyName(e.Name).Name + ".dll"))
-            .Where(System.IO.File.Exists).Select(Assembly.LoadFrom).FirstOrDefault();
         var apps = new List<object>();
         foreach (var path in args)
         {
