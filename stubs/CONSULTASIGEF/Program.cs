@@ -23,11 +23,6 @@ static class Program
         var exe = Assembly.GetEntryAssembly().Location.Replace('\\', Path.DirectorySeparatorChar);
         var here = Path.GetDirectoryName(exe);
         var service = Path.Combine(here, ConfigurationManager.AppSettings["PASTASIGEF"] ?? "PARCELAS");
-        if (code.Length == 0 || code == "." || code == ".." || code.IndexOfAny(Path.GetInvalidFileNameChars().Concat(new[] { '\\', '/' }).ToArray()) >= 0)
-        {
-            Console.Error.WriteLine("CONSULTASIGEF: codigo invalido: " + code);
-            return 1;
-        }
         var parcel = Path.Combine(service, code);
         if (!tables.All(t => File.Exists(Path.Combine(parcel, t + ".csv"))))
         {
