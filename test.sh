@@ -7,6 +7,9 @@ export MONO_IOMAP=all
 dotnet build CAD.slnx -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+# The tests run in a home of their own: Mono keeps the registry (HKCU) and the file dialogs' last
+# folder under ~/.mono, and a folder left there from another checkout hangs the dialogs.
+export HOME=$(mktemp -d)
 passed=0 failed=0
 for dll in tests/*/bin/Debug/*.Tests.dll; do
   out=$(mono "$runner" "$dll" -parallel none 2>&1)
