@@ -61,25 +61,16 @@ Public Class PARCELASIGEFTests
 
     ''' <summary>
     ''' Calls the Lisp function on a UI thread and runs script on its dialog; gives (XRETCOD, XCODIGO).
-    ''' The script is posted to the dialog's message loop, so that the message boxes its clicks open
-    ''' are closed by Dialogs (whose timer does not tick again while it runs a script). The script
-    ''' must close the dialog.
+    ''' The script must close the dialog.
     ''' </summary>
     Private Shared Function Chamar(csv As Boolean, script As Action(Of Form)) As Tuple(Of Integer, String)
         Dim r As ResultBuffer = Nothing
-        Dim falha As Exception = Nothing
         Dim c As New ClassPARCELASIGEF
         Dialogs.Run(Sub() r = If(csv, c.FPARCELASIGEFCSV(New ResultBuffer()), c.FPARCELASIGEF(New ResultBuffer())),
-            Sub(f) f.BeginInvoke(Sub()
-                                     Try
-                                         script(f)
-                                         If f.Visible Then Throw New Exception("the dialog stayed open")
-                                     Catch ex As Exception
-                                         falha = ex
-                                         f.Close()
-                                     End Try
-                                 End Sub))
-        If falha IsNot Nothing Then Throw New Exception(falha.Message, falha)
+            Sub(f)
+                script(f)
+                If f.Visible Then Throw New Exception("the dialog stayed open")
+            End Sub)
         Dim a = r.AsArray()
         Return Tuple.Create(CInt(a(0).Value), CStr(a(1).Value))
     End Function

@@ -55,29 +55,18 @@ Public Class FormMEMORIALTests
     End Sub
 
     ''' <summary>
-    ''' Roda o comando; o roteiro age no formulário depois que ele aparece (postado, para que os
-    ''' diálogos que abrir sejam vistos pelo Dialogs) e deve fechá-lo; outro recebe os demais
-    ''' formulários (diálogos de arquivo, FORMBD).
+    ''' Roda o comando; o roteiro age no formulário depois que ele aparece e deve fechá-lo; outro
+    ''' recebe os demais formulários (diálogos de arquivo, FORMBD).
     ''' </summary>
     Private Shared Sub Abre(roteiro As Action(Of FormMEMORIAL), Optional outro As Action(Of Form) = Nothing)
-        Dim falha As Exception = Nothing
         Dialogs.Run(Sub() Call New ClassMEMORIALINCRA().MEMORIALINCRA(),
                     Sub(f)
-                        Dim m = TryCast(f, FormMEMORIAL)
-                        If m Is Nothing Then
-                            If outro IsNot Nothing Then outro(f)
-                            Return
+                        If TypeOf f Is FormMEMORIAL Then
+                            roteiro(CType(f, FormMEMORIAL))
+                        ElseIf outro IsNot Nothing Then
+                            outro(f)
                         End If
-                        m.BeginInvoke(Sub()
-                                          Try
-                                              roteiro(m)
-                                          Catch ex As Exception
-                                              falha = ex
-                                              m.Close()
-                                          End Try
-                                      End Sub)
                     End Sub)
-        If falha IsNot Nothing Then Throw New Exception(falha.Message, falha)
     End Sub
 
     ''' <summary>Responde ao diálogo de arquivo como o usuário: digita o nome e confirma.</summary>
