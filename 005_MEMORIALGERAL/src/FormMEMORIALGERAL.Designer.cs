@@ -230,6 +230,8 @@ namespace MEMORIALGERAL
 		private void ComboBox1_TextChanged(object eventSender, System.EventArgs eventArgs)
 		{
 			int i = ComboBox1.SelectedIndex;
+			if (i < 0)
+				return;
 			string n = Strings.Mid(XLPONTO[i], 1, 1);
 			TXTPONTO.Text = n + Strings.Mid(TXTPONTO.Text, 2);
 			XPONTO[ILBP] = TXTPONTO.Text;
@@ -243,6 +245,8 @@ namespace MEMORIALGERAL
 		private void ComboBox2_TextChanged(object eventSender, System.EventArgs eventArgs)
 		{
 			int i = ComboBox2.SelectedIndex;
+			if (i < 0)
+				return;
 			TXTSITUACAO.Text = XLSITUAX[i];
 		}
 

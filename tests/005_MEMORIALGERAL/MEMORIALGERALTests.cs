@@ -115,6 +115,10 @@ public class MEMORIALGERALTests : IDisposable
             var rows = Rows(f);
             Assert.Contains("V-03", rows[2]);
             Assert.Equal(new[] { "M-01", "M-02", "V-03", "M-04", "M-01" }, Field<string[]>(f, "XPONTO").Take(5));
+            // Cleared or typed over, with no item selected, the type leaves the point as it is.
+            f.ComboBox1.SelectedIndex = -1;
+            f.ComboBox1.Text = "Z-Outro";
+            Assert.Equal("V-03", f.TXTPONTO.Text);
         });
     }
 
@@ -142,6 +146,10 @@ public class MEMORIALGERALTests : IDisposable
             f.ComboBox2.SelectedIndex = 1;
             Assert.Equal(" na margem esquerda do Córrego XXXX ", f.TXTSITUACAO.Text);
             f.ComboBox2.SelectedIndex = 5;
+            Assert.Equal(" na XXXXXXX ", f.TXTSITUACAO.Text);
+            // Cleared or typed over, with no item selected, the situation leaves the text as it is.
+            f.ComboBox2.SelectedIndex = -1;
+            f.ComboBox2.Text = "Rio";
             Assert.Equal(" na XXXXXXX ", f.TXTSITUACAO.Text);
         });
     }
