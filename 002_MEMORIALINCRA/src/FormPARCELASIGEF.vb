@@ -72,6 +72,7 @@ Public Class FormPARCELASIGEF
             ' This blocks the form until the helper exits, so the CSV files are looked for only
             ' after it has ended.
             processProcura.WaitForExit()
+            processProcura.Dispose()
 
             Dim DIRTXT As String = ModMEMORIALINCRA.XDRV + "SIGEF\" + ModMEMORIALINCRA.XCODIGO + "-informa.csv"
             Dim DIRTXT1 As String = ModMEMORIALINCRA.XDRV + "SIGEF\" + ModMEMORIALINCRA.XCODIGO + "-vertices.csv"

@@ -29,6 +29,7 @@ Public Class FormPARCELASIGEFCSV
 
             Dim processProcura As System.Diagnostics.Process = System.Diagnostics.Process.Start(processInf)
             processProcura.WaitForExit()
+            processProcura.Dispose()
 
             Dim DIRTXT As String = ModMEMORIALINCRA.XDRV + "SIGEF\" + ModMEMORIALINCRA.XCODIGO + "-informa.csv"
             Dim DIRTXT1 As String = ModMEMORIALINCRA.XDRV + "SIGEF\" + ModMEMORIALINCRA.XCODIGO + "-vertices.csv"
