@@ -78,11 +78,13 @@ Public Class FCDATUMNET3Tests
     End Sub
 
     <Fact>
-    Public Sub FCRTMGEO_BringsTheRtmPointBack()
+    Public Sub FCRTMGEO_BringsTheRtmPointBack_WithoutMessageBoxes()
         Dim r As Double() = Nothing
         Dialogs.Run(Sub() r = Values(New FCDATUMNET3.ClassFCDATUM().FCRTMGEO(Args(3S, 440856.43766167486, 2400044.7911253325, 47S, "S", "W"))))
         Assert.Equal(-23.5, r(0), 8)
         Assert.Equal(-46.6, r(1), 8)
+        ' Its working values go to the debug output, not to message boxes the user must close.
+        Assert.Empty(Dialogs.Messages)
     End Sub
 
     ' SAD-69 to SIRGAS2000 moves a point in São Paulo some 50-80 m; the way back returns it.
