@@ -131,6 +131,8 @@ Public Class ClassFCDATUM
         End Using
 
         bm.Save(MYIMG, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img1.Dispose()
+        bm.Dispose()
 
         ' Image.FromFile keeps the file locked until the image is disposed. Copying into a
         ' MemoryStream and disposing releases myimg.jpg, so the next call can overwrite it.
@@ -296,7 +298,7 @@ Public Class ClassFCDATUM
 
         ' LAT·Sign(LAT) is |LAT| (and 0 at the equator), so these terms work on the absolute
         ' latitude.
-        S2 = 1.29852166793243E-32 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 5 / 720 * (61 - 58 * Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 4 + 270 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(LAT * Math.Sign(LAT)) ^ 2 - 330 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Sin(LAT * Math.Sign(LAT)) ^ 2) * 0.999995 * 1.0E+24
+        S2 = 1.29852166793243E-32 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 5 / 720 * (61 - 58 * Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 4 + 270 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 - 330 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) ^ 2) * 0.999995 * 1.0E+24
 
         S4 = 2.6783932024479E-27 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 5 / 120 * (5 - 18 * Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 4 + 14 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 - 58 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) ^ 2) * 0.999995 * 1.0E+20
 
@@ -918,7 +920,7 @@ Public Class ClassFCDATUM
         T15P = T15 * P
         T16 = Math.Tan(PHI) / (3 * NR ^ 3 * SEN1) * (1 + Math.Tan(PHI) ^ 2 - EX2 ^ 2 * Math.Cos(PHI) ^ 2 - 2 * EX2 ^ 4 * Math.Cos(PHI) ^ 4) * 1.0E+18 / 0.9988004799360002
         T16P = T16 * P ^ 3
-        T17 = Math.Tan(PHI) / 15 / NR ^ 5 / SEN1 * (2 + 5 * Math.Tan(PHI) ^ 5 + 3 * Math.Tan(PHI) ^ 4) * 1.0E+30 / 0.9980015993601282
+        T17 = Math.Tan(PHI) / 15 / NR ^ 5 / SEN1 * (2 + 5 * Math.Tan(PHI) ^ 2 + 3 * Math.Tan(PHI) ^ 4) * 1.0E+30 / 0.9980015993601282
         T17P = T17 * P ^ 5
 
         ' Convergence is negated for eastings above 500000.
@@ -2139,8 +2141,8 @@ Public Class ClassFCDATUM
         LAT_M = MINS.PadLeft(2, "0"c)
         Dim RSLON, MNLON, SCLON, CONVM As Double
         LAT_S = Fix(Val(SEGS)).ToString.PadLeft(2, "0"c)
-        LAT_F = Val(SEGS).ToString
-        LAT_F = Fix((Val(LAT_F) - Fix(Val(LAT_S))) * 100000).ToString.PadLeft(5, "0"c)
+        LAT_F = CDbl(SEGS).ToString
+        LAT_F = Fix((CDbl(LAT_F) - Fix(Val(LAT_S))) * 100000).ToString.PadLeft(5, "0"c)
 
         VALOR = XXLONDEC
         GRS = CStr(Math.Abs(Fix(VALOR)))
@@ -2149,8 +2151,8 @@ Public Class ClassFCDATUM
         LON_G = GRS
         LON_M = MINS.PadLeft(2, "0"c)
         LON_S = Fix(Val(SEGS)).ToString.PadLeft(2, "0"c)
-        LON_F = Val(SEGS).ToString
-        LON_F = Fix((Val(LON_F) - Fix(Val(LON_S))) * 100000).ToString.PadLeft(5, "0"c)
+        LON_F = CDbl(SEGS).ToString
+        LON_F = Fix((CDbl(LON_F) - Fix(Val(LON_S))) * 100000).ToString.PadLeft(5, "0"c)
 
         ' Packs each angle as D.MMSSfffff: whole degrees, two minute digits, two second digits
         ' and five fractional-second digits.
@@ -2193,7 +2195,9 @@ Public Class ClassFCDATUM
         ' 3.
         MCX = CInt(Int(LONDEC / 6) * 6 + 3)
         FUSO1 = CInt(Int(MCX / 6) + 31)
-        MCC = MCX
+        ' Scale factor and convergence are taken about MC, the meridian the point was converted
+        ' with, even where the point lies beyond the edge of that meridian's zone.
+        MCC = If(XXEW = "W", -MC, MC)
         FUSO2 = CInt(Int(MCC / 6) + 31)
 
         'Fator de escala
