@@ -131,6 +131,8 @@ Public Class ClassFCDATUM
         End Using
 
         bm.Save(MYIMG, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img1.Dispose()
+        bm.Dispose()
 
         ' Image.FromFile keeps the file locked until the image is disposed. Copying into a
         ' MemoryStream and disposing releases myimg.jpg, so the next call can overwrite it.
@@ -296,7 +298,7 @@ Public Class ClassFCDATUM
 
         ' LAT·Sign(LAT) is |LAT| (and 0 at the equator), so these terms work on the absolute
         ' latitude.
-        S2 = 1.29852166793243E-32 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 5 / 720 * (61 - 58 * Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 4 + 270 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(LAT * Math.Sign(LAT)) ^ 2 - 330 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Sin(LAT * Math.Sign(LAT)) ^ 2) * 0.999995 * 1.0E+24
+        S2 = 1.29852166793243E-32 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 5 / 720 * (61 - 58 * Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 4 + 270 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 - 330 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) ^ 2) * 0.999995 * 1.0E+24
 
         S4 = 2.6783932024479E-27 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 5 / 120 * (5 - 18 * Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 4 + 14 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 - 58 * (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Sin(RADIANOS(LAT * Math.Sign(LAT))) ^ 2) * 0.999995 * 1.0E+20
 
@@ -494,39 +496,40 @@ Public Class ClassFCDATUM
             B51 = LIM1A - B50
         End If
 
-        MsgBox("E4 = " & XUTME.ToString("F4"))
-        MsgBox("F4 = " & XUTMN.ToString("F4"))
-        MsgBox("G4 = " & NS1)
-        MsgBox("H4 = " & B1.ToString("F4"))
-        MsgBox("I4 = " & B2.ToString("F4"))
-        MsgBox("J4 = " & LAT1.ToString("F8"))
-        MsgBox("K4 = " & LAT2.ToString("F8"))
-        MsgBox("L4 = " & LAT3.ToString("F8"))
-        MsgBox("M4 = " & LAT4.ToString("F8"))
-        MsgBox("N4 = " & LAT5.ToString("F8"))
-        MsgBox("O4 = " & LAT4GR.ToString("F8"))
-        MsgBox("P4 = " & B49.ToString("F8"))
-        MsgBox("Q4 = " & B50.ToString("F9"))
-        MsgBox("R4 = " & B51.ToString("F8"))
-        MsgBox("S4 = " & A_2.ToString("F9"))
-        MsgBox("T4 = " & A_3A.ToString("F9"))
-        MsgBox("U4 = " & String.Format("{0,5:0.00000e+00}", B4))
-        MsgBox("V4 = " & String.Format("{0,8:0.00000e+00}", B5))
-        MsgBox("W4 = " & String.Format("{0,11:0.00000e+00}", B6))
-        MsgBox("X4 = " & String.Format("{0,14:0.00000e+00}", b7))
-        MsgBox("Y4 = " & RM.ToString("F4"))
-        MsgBox("Z4 = " & B3.ToString("F5"))
-        MsgBox("AA4 = " & B8.ToString("F8"))
-        MsgBox("AB4 = " & B9.ToString("F9"))
-        MsgBox("AC4 = " & String.Format("{0,5:0.00000e+00}", B10))
-        MsgBox("AD4 = " & String.Format("{0,8:0.00000e+00}", B11))
-        MsgBox("AE4 = " & B16.ToString("F9"))
-        MsgBox("AF4 = " & B25.ToString("F9"))
-        MsgBox("AG4 = " & B30.ToString("F6"))
-        MsgBox("AH4 = " & B38.ToString("F5"))
-        MsgBox("AI4 = " & B42.ToString("F5"))
-        MsgBox("AJ4 = " & B48.ToString("F7"))
-        MsgBox("AK4 = " & P.ToString("F8"))
+        ' Working values, named after spreadsheet cells, go to the debug output only.
+        Debug.Print("E4 = " & XUTME.ToString("F4"))
+        Debug.Print("F4 = " & XUTMN.ToString("F4"))
+        Debug.Print("G4 = " & NS1)
+        Debug.Print("H4 = " & B1.ToString("F4"))
+        Debug.Print("I4 = " & B2.ToString("F4"))
+        Debug.Print("J4 = " & LAT1.ToString("F8"))
+        Debug.Print("K4 = " & LAT2.ToString("F8"))
+        Debug.Print("L4 = " & LAT3.ToString("F8"))
+        Debug.Print("M4 = " & LAT4.ToString("F8"))
+        Debug.Print("N4 = " & LAT5.ToString("F8"))
+        Debug.Print("O4 = " & LAT4GR.ToString("F8"))
+        Debug.Print("P4 = " & B49.ToString("F8"))
+        Debug.Print("Q4 = " & B50.ToString("F9"))
+        Debug.Print("R4 = " & B51.ToString("F8"))
+        Debug.Print("S4 = " & A_2.ToString("F9"))
+        Debug.Print("T4 = " & A_3A.ToString("F9"))
+        Debug.Print("U4 = " & String.Format("{0,5:0.00000e+00}", B4))
+        Debug.Print("V4 = " & String.Format("{0,8:0.00000e+00}", B5))
+        Debug.Print("W4 = " & String.Format("{0,11:0.00000e+00}", B6))
+        Debug.Print("X4 = " & String.Format("{0,14:0.00000e+00}", b7))
+        Debug.Print("Y4 = " & RM.ToString("F4"))
+        Debug.Print("Z4 = " & B3.ToString("F5"))
+        Debug.Print("AA4 = " & B8.ToString("F8"))
+        Debug.Print("AB4 = " & B9.ToString("F9"))
+        Debug.Print("AC4 = " & String.Format("{0,5:0.00000e+00}", B10))
+        Debug.Print("AD4 = " & String.Format("{0,8:0.00000e+00}", B11))
+        Debug.Print("AE4 = " & B16.ToString("F9"))
+        Debug.Print("AF4 = " & B25.ToString("F9"))
+        Debug.Print("AG4 = " & B30.ToString("F6"))
+        Debug.Print("AH4 = " & B38.ToString("F5"))
+        Debug.Print("AI4 = " & B42.ToString("F5"))
+        Debug.Print("AJ4 = " & B48.ToString("F7"))
+        Debug.Print("AK4 = " & P.ToString("F8"))
 
         If XNS = "N" Then
             XLATDEC = B49
@@ -544,14 +547,14 @@ Public Class ClassFCDATUM
         LON1GMS1 = Int((XLONDEC * Math.Sign(XLONDEC) - Int(XLONDEC * Math.Sign(XLONDEC))) * 60)
         LON1GMS2 = ((XLONDEC * Math.Sign(XLONDEC) - Int(XLONDEC * Math.Sign(XLONDEC))) * 60 - Int((XLONDEC * Math.Sign(XLONDEC) - Int(XLONDEC * Math.Sign(XLONDEC))) * 60)) * 60
 
-        MsgBox("AL4 = " & XLATDEC.ToString("F8"))
-        MsgBox("AM4 = " & LAT4GMS0.ToString("F0"))
-        MsgBox("AN4 = " & LAT4GMS1.ToString("F0"))
-        MsgBox("AO4 = " & LAT4GMS2.ToString("F4"))
-        MsgBox("AP4 = " & XLONDEC.ToString("F8"))
-        MsgBox("AQ4 = " & LON1GMS0.ToString("F0"))
-        MsgBox("AR4 = " & LON1GMS1.ToString("F0"))
-        MsgBox("AS4 = " & LON1GMS2.ToString("F4"))
+        Debug.Print("AL4 = " & XLATDEC.ToString("F8"))
+        Debug.Print("AM4 = " & LAT4GMS0.ToString("F0"))
+        Debug.Print("AN4 = " & LAT4GMS1.ToString("F0"))
+        Debug.Print("AO4 = " & LAT4GMS2.ToString("F4"))
+        Debug.Print("AP4 = " & XLONDEC.ToString("F8"))
+        Debug.Print("AQ4 = " & LON1GMS0.ToString("F0"))
+        Debug.Print("AR4 = " & LON1GMS1.ToString("F0"))
+        Debug.Print("AS4 = " & LON1GMS2.ToString("F4"))
 
         VVLONDEC = XLONDEC
         VVLATDEC = XLATDEC
@@ -917,7 +920,7 @@ Public Class ClassFCDATUM
         T15P = T15 * P
         T16 = Math.Tan(PHI) / (3 * NR ^ 3 * SEN1) * (1 + Math.Tan(PHI) ^ 2 - EX2 ^ 2 * Math.Cos(PHI) ^ 2 - 2 * EX2 ^ 4 * Math.Cos(PHI) ^ 4) * 1.0E+18 / 0.9988004799360002
         T16P = T16 * P ^ 3
-        T17 = Math.Tan(PHI) / 15 / NR ^ 5 / SEN1 * (2 + 5 * Math.Tan(PHI) ^ 5 + 3 * Math.Tan(PHI) ^ 4) * 1.0E+30 / 0.9980015993601282
+        T17 = Math.Tan(PHI) / 15 / NR ^ 5 / SEN1 * (2 + 5 * Math.Tan(PHI) ^ 2 + 3 * Math.Tan(PHI) ^ 4) * 1.0E+30 / 0.9980015993601282
         T17P = T17 * P ^ 5
 
         ' Convergence is negated for eastings above 500000.
@@ -2138,8 +2141,8 @@ Public Class ClassFCDATUM
         LAT_M = MINS.PadLeft(2, "0"c)
         Dim RSLON, MNLON, SCLON, CONVM As Double
         LAT_S = Fix(Val(SEGS)).ToString.PadLeft(2, "0"c)
-        LAT_F = Val(SEGS).ToString
-        LAT_F = Fix((Val(LAT_F) - Fix(Val(LAT_S))) * 100000).ToString.PadLeft(5, "0"c)
+        LAT_F = CDbl(SEGS).ToString
+        LAT_F = Fix((CDbl(LAT_F) - Fix(Val(LAT_S))) * 100000).ToString.PadLeft(5, "0"c)
 
         VALOR = XXLONDEC
         GRS = CStr(Math.Abs(Fix(VALOR)))
@@ -2148,8 +2151,8 @@ Public Class ClassFCDATUM
         LON_G = GRS
         LON_M = MINS.PadLeft(2, "0"c)
         LON_S = Fix(Val(SEGS)).ToString.PadLeft(2, "0"c)
-        LON_F = Val(SEGS).ToString
-        LON_F = Fix((Val(LON_F) - Fix(Val(LON_S))) * 100000).ToString.PadLeft(5, "0"c)
+        LON_F = CDbl(SEGS).ToString
+        LON_F = Fix((CDbl(LON_F) - Fix(Val(LON_S))) * 100000).ToString.PadLeft(5, "0"c)
 
         ' Packs each angle as D.MMSSfffff: whole degrees, two minute digits, two second digits
         ' and five fractional-second digits.
@@ -2192,7 +2195,9 @@ Public Class ClassFCDATUM
         ' 3.
         MCX = CInt(Int(LONDEC / 6) * 6 + 3)
         FUSO1 = CInt(Int(MCX / 6) + 31)
-        MCC = MCX
+        ' Scale factor and convergence are taken about MC, the meridian the point was converted
+        ' with, even where the point lies beyond the edge of that meridian's zone.
+        MCC = If(XXEW = "W", -MC, MC)
         FUSO2 = CInt(Int(MCC / 6) + 31)
 
         'Fator de escala
