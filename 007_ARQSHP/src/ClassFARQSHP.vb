@@ -31,7 +31,8 @@ Public Class ClassFARQSHP
     End Sub
 
     ''' <summary>
-    ''' Writes a text report of the shape file named in the first argument and returns "OK".
+    ''' Writes a text report of the shape file named in the first argument and returns "OK"; when
+    ''' the shape file cannot be read it shows "ERRO" with the reason and returns "ERRO".
     ''' </summary>
     <Autodesk.AutoCAD.Runtime.LispFunction("FSHPIMP")> _
     Public Function FSHPIMP(ByVal rbfArgs As Autodesk.AutoCAD.DatabaseServices.ResultBuffer) As String
@@ -53,9 +54,11 @@ Public Class ClassFARQSHP
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".TXT"
         Dim x As Integer
         FileOpen(1, OutPut, OpenMode.Output)
+        Dim Result As String
+        Result = "OK"
 
-        ' An error inside this block ends the report at that point; Dispose and FileClose below
-        ' still run and the result is still "OK".
+        ' An error inside this block ends the report at that point and shows "ERRO" with its
+        ' message; Dispose and FileClose below still run and the result is "ERRO".
         Try
             With ObjShp
                 ' Define Modo de Leitura
@@ -136,13 +139,13 @@ Public Class ClassFARQSHP
                 Next
             End With
         Catch ex As Exception
+            MsgBox("ERRO" + vbCrLf + vbCrLf + ex.Message)
+            Result = "ERRO"
         End Try
 
         ' ENDOF LOOP DE LEITURA
         ObjShp.Dispose()
         FileClose(1)
-        Dim Result As String
-        Result = "OK"
         Return Result
     End Function
     ''' <summary>
@@ -171,55 +174,60 @@ Public Class ClassFARQSHP
         Dim iTPFShape As String
 
         FileOpen(3, iArq, OpenMode.Input)
-        VLN = LineInput(3)
-        ' The first line names the shape type after one leading character, so "*shpPolygon" gives
-        ' "shpPolygon"; Option Compare Text makes the match case-insensitive.
-        iTPFShape = Mid(VLN, 2)
-        ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
-
-        With ObjShpIMP
-            Select Case iTPFShape
-                Case "shpPolygon"
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolygon)
-                Case "shpPolyLine"
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolyLine)
-                Case "shpPoint"
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPoint)
-                ' An unknown type only shows a message; the steps below still run.
-                Case Else
-                    MsgBox("ERRO")
-            End Select
-
-            ' Field definitions must exist before AppendFieldDefs, and values can only be set
-            ' after it.
-            NewFLD = .ShapeFields.CreateField("TextField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftString, 10)
-            NewFLD = .ShapeFields.CreateField("NumField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftNumber, 5, 2)
-            NewFLD = .ShapeFields.CreateField("DateField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftDate)
-            .AppendFieldDefs()
-            .ShapeFields.Item(1).Value = "NUM" & Chr(189)
-            .ShapeFields.Item(2).Value = 1.23
-            .ShapeFields.Item(3).Value = Now
-
-            'Cria uma Parcela na Memória.             
+        Try
             VLN = LineInput(3)
-            ' Fixed columns: 1-10 label, 11-30 X, 31-50 Y. EOF turns true right after the last
-            ' line is read, so that line is never added; the file needs a closing line after the
-            ' last vertex.
-            While Not EOF(3)
-                vTTT = Mid(VLN, 1, 10)
-                ' A blank or non-numeric column raises an error when converted to Double.
-                xxx = Mid(VLN, 11, 20)
-                yyy = Mid(VLN, 31, 20)
-                VPt = .Vertices.AddVertice(xxx, yyy)
+            ' The first line names the shape type after one leading character, so "*shpPolygon" gives
+            ' "shpPolygon"; Option Compare Text makes the match case-insensitive.
+            iTPFShape = Mid(VLN, 2)
+            ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
+
+            With ObjShpIMP
+                Select Case iTPFShape
+                    Case "shpPolygon"
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolygon)
+                    Case "shpPolyLine"
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolyLine)
+                    Case "shpPoint"
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPoint)
+                    ' An unknown type shows a message and ends the call; no file is written.
+                    Case Else
+                        MsgBox("ERRO")
+                        Return "ERRO"
+                End Select
+
+                ' Field definitions must exist before AppendFieldDefs, and values can only be set
+                ' after it.
+                NewFLD = .ShapeFields.CreateField("TextField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftString, 10)
+                NewFLD = .ShapeFields.CreateField("NumField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftNumber, 5, 2)
+                NewFLD = .ShapeFields.CreateField("DateField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftDate)
+                .AppendFieldDefs()
+                .ShapeFields.Item(1).Value = "NUM" & Chr(189)
+                .ShapeFields.Item(2).Value = 1.23
+                .ShapeFields.Item(3).Value = Now
+
+                'Cria uma Parcela na Memória.             
                 VLN = LineInput(3)
-            End While
+                ' Fixed columns: 1-10 label, 11-30 X, 31-50 Y. EOF turns true right after the last
+                ' line is read, so that line is never added; the file needs a closing line after the
+                ' last vertex.
+                While Not EOF(3)
+                    vTTT = Mid(VLN, 1, 10)
+                    ' A blank or non-numeric column raises an error when converted to Double.
+                    xxx = Mid(VLN, 11, 20)
+                    yyy = Mid(VLN, 31, 20)
+                    VPt = .Vertices.AddVertice(xxx, yyy)
+                    VLN = LineInput(3)
+                End While
 
-            .CreateShape()
+                .CreateShape()
 
-        End With
-        ' ENDOF LOOP DE LEITURA
+            End With
+            ' ENDOF LOOP DE LEITURA
+        Finally
+            FileClose(3)
+            If ObjShpIMP IsNot Nothing Then ObjShpIMP.Dispose()
+        End Try
 
-        FileClose(3)
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
         Dim Result As String
         Result = "OK"
@@ -252,57 +260,62 @@ Public Class ClassFARQSHP
         ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
         With ObjShpIMP
             FileOpen(3, iArq, OpenMode.Input)
-            VLN = LineInput(3)
-            iTPFShape = Mid(VLN, 2)
-            Select Case iTPFShape
-                Case "shpPolygon"
-                    MsgBox("Shape Poligono")
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolygon)
-                Case "shpPolyLine"
-                    MsgBox("Shape PoliLine")
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolyLine)
-                Case "shpPoint"
-                    MsgBox("Shape Ponto")
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPoint)
-                Case "shpPointZ"
-                    MsgBox("Shape Ponto")
-                    .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPointZ)
-                Case Else
-                    MsgBox("ERRO")
-            End Select
-
-            NewFLD = .ShapeFields.CreateField("TextField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftString, 10)
-            NewFLD = .ShapeFields.CreateField("NumField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftNumber, 5, 2)
-            NewFLD = .ShapeFields.CreateField("DateField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftDate)
-            .AppendFieldDefs()
-            'Cria uma Parcela na Memória.             
-            While Not EOF(3)
-                ' Every record gets the same field values.
-                .ShapeFields.Item(1).Value = "NUM" & Chr(189)
-                .ShapeFields.Item(2).Value = 1.23
-                .ShapeFields.Item(3).Value = Now
+            Try
                 VLN = LineInput(3)
-                ' This loop does not check EOF, so a block with no closing "**" raises an error at
-                ' the end of the file.
-                While VLN <> "**"
-                    vTTT = Mid(VLN, 1, 10)
-                    xxx = Mid(VLN, 11, 20)
-                    yyy = Mid(VLN, 31, 20)
-                    If iTPFShape = "shpPointZ" Then
-                        zzz = Mid(VLN, 41, 20)
-                        VPt = .Vertices.AddVertice(xxx, yyy, zzz)
-                    Else
-                        VPt = .Vertices.AddVertice(xxx, yyy)
-                    End If
+                iTPFShape = Mid(VLN, 2)
+                Select Case iTPFShape
+                    Case "shpPolygon"
+                        MsgBox("Shape Poligono")
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolygon)
+                    Case "shpPolyLine"
+                        MsgBox("Shape PoliLine")
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolyLine)
+                    Case "shpPoint"
+                        MsgBox("Shape Ponto")
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPoint)
+                    Case "shpPointZ"
+                        MsgBox("Shape Ponto")
+                        .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPointZ)
+                    Case Else
+                        MsgBox("ERRO")
+                        Return "ERRO"
+                End Select
 
+                NewFLD = .ShapeFields.CreateField("TextField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftString, 10)
+                NewFLD = .ShapeFields.CreateField("NumField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftNumber, 5, 2)
+                NewFLD = .ShapeFields.CreateField("DateField", ArcShapeFileDLL.ShapeFiles.eFieldType.ftDate)
+                .AppendFieldDefs()
+                'Cria uma Parcela na Memória.             
+                While Not EOF(3)
+                    ' Every record gets the same field values.
+                    .ShapeFields.Item(1).Value = "NUM" & Chr(189)
+                    .ShapeFields.Item(2).Value = 1.23
+                    .ShapeFields.Item(3).Value = Now
                     VLN = LineInput(3)
+                    ' This loop does not check EOF, so a block with no closing "**" raises an error at
+                    ' the end of the file.
+                    While VLN <> "**"
+                        vTTT = Mid(VLN, 1, 10)
+                        xxx = Mid(VLN, 11, 20)
+                        yyy = Mid(VLN, 31, 20)
+                        If iTPFShape = "shpPointZ" Then
+                            zzz = Mid(VLN, 51, 20)
+                            VPt = .Vertices.AddVertice(xxx, yyy, zzz)
+                        Else
+                            VPt = .Vertices.AddVertice(xxx, yyy)
+                        End If
+
+                        VLN = LineInput(3)
+                    End While
+                    .CreateShape()
                 End While
-                .CreateShape()
-            End While
+            Finally
+                FileClose(3)
+                .Dispose()
+            End Try
         End With
         ' ENDOF LOOP DE LEITURA
 
-        FileClose(3)
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
         Dim Result As String
         Result = "OK"

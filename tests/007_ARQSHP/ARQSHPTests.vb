@@ -27,11 +27,10 @@ Public Class ARQSHPTests
         Return result
     End Function
 
-    ' A vertex line: label in columns 1-10, X in 11-30, Y in 31-50 (Y in 31-40 and Z ending at
-    ' column 60 when z is given).
-    Private Shared Function Vertex(label As String, x As Double, y As Double, Optional z As String = Nothing) As String
-        If z Is Nothing Then Return label.PadRight(10) & x.ToString().PadLeft(20) & y.ToString().PadLeft(20)
-        Return label.PadRight(10) & x.ToString().PadLeft(20) & y.ToString().PadLeft(10) & z.PadLeft(20)
+    ' A vertex line: label in columns 1-10, X in 11-30, Y in 31-50 (and Z in 51-70 when z is given).
+    Private Shared Function Vertex(label As String, x As Object, y As Double, Optional z As String = Nothing) As String
+        Dim line As String = label.PadRight(10) & x.ToString().PadLeft(20) & y.ToString().PadLeft(20)
+        Return If(z Is Nothing, line, line & z.PadLeft(20))
     End Function
 
     ' The report lines FSHPIMP writes beside the shape file.
@@ -102,11 +101,11 @@ Public Class ARQSHPTests
     <Fact>
     Public Sub FSHPEXPX_PointZKeepsZ()
         File.WriteAllLines(Path.Combine(folder, "cotas.txt"),
-            {"*shpPointZ", Vertex("M1", 10, 20, 101.5.ToString()), "**", Vertex("M2", 30, 40, 99.25.ToString()), "**"})
+            {"*shpPointZ", Vertex("M1", 300000.5, 7400100.5, 812.35.ToString()), "**", Vertex("M2", 30, 40, 99.25.ToString()), "**"})
 
         Lisp("FSHPEXPX", "cotas.txt")
 
-        Assert.Equal({VertexLine(1, 10, 20, 101.5, 1), VertexLine(1, 30, 40, 99.25, 1)},
+        Assert.Equal({VertexLine(1, 300000.5, 7400100.5, 812.35, 1), VertexLine(1, 30, 40, 99.25, 1)},
                      Report("cotas.SHP").Where(Function(l) l.StartsWith("*** ")))
     End Sub
 
@@ -114,10 +113,32 @@ Public Class ARQSHPTests
     Public Sub FSHPEXP_UnknownTypeShowsErroAndWritesNoFile()
         File.WriteAllLines(Path.Combine(folder, "circ.txt"), {"*shpCircle", Vertex("P1", 1, 2), "FIM"})
 
-        Lisp("FSHPEXP", "circ.txt")
+        Assert.Equal("ERRO", Lisp("FSHPEXP", "circ.txt"))
 
-        Assert.Equal("ERRO", Dialogs.Messages.First())
+        Assert.Equal({"ERRO"}, Dialogs.Messages)
         Assert.False(File.Exists(Path.Combine(folder, "circ.SHP")))
+    End Sub
+
+    <Fact>
+    Public Sub FSHPIMP_MissingShapeFileShowsErro()
+        Assert.Equal("ERRO", Lisp("FSHPIMP", "missing.shp"))
+        Assert.StartsWith("ERRO", Dialogs.Messages.Single())
+    End Sub
+
+    ' The error of a non-numeric X reaches the caller, and the text file is closed all the same:
+    ' the next call, on the same thread as in the host (file numbers are kept per thread), runs.
+    <Fact>
+    Public Sub FSHPEXP_NonNumericCoordinateClosesItsFile()
+        File.WriteAllLines(Path.Combine(folder, "bad.txt"), {"*shpPoint", Vertex("P1", "abc", 2), "FIM"})
+        File.WriteAllLines(Path.Combine(folder, "good.txt"), {"*shpPoint", Vertex("P1", 1, 2), "FIM"})
+        Dim arg = Function(file As String) New ResultBuffer(New TypedValue(LispDataType.Text, Path.Combine(folder, file)))
+        Dim result As String = Nothing
+
+        Dialogs.Run(Sub()
+                        Assert.ThrowsAny(Of InvalidCastException)(Function() New ARQSHP.ClassFARQSHP().FSHPEXP(arg("bad.txt")))
+                        result = New ARQSHP.ClassFARQSHP().FSHPEXP(arg("good.txt"))
+                    End Sub)
+        Assert.Equal("OK", result)
     End Sub
 
 End Class
