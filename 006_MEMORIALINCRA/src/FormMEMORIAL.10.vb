@@ -172,10 +172,13 @@ Partial Public Class FormMEMORIAL
             graus = (Ponto) + DELTA_LONG / 3600
         End If
         ' Fix and Abs drop the sign, so the hemisphere is carried only by the W or S suffix.
-        ' Seconds get three decimals with the point replaced by a comma.
+        ' Seconds get three decimals, carry into the minutes when they round to 60, and have the
+        ' point replaced by a comma.
         grau = Math.Abs(Fix(graus))
         minuto = Math.Abs(Fix((graus - Fix(graus)) * 60))
         segundo = Format(Math.Abs(((graus - Fix(graus)) * 60 - Fix((graus - Fix(graus)) * 60)) * 60), "00.000")
+        If Mid(segundo, 1, 2) = "60" Then segundo = "00" & Mid(segundo, 3) : minuto = minuto + 1
+        If minuto = "60" Then minuto = "0" : grau = grau + 1
         segundo = Replace(segundo, ".", ",")
         VLO = grau & "°" & minuto & "'" & segundo & Chr(34) & " W"
         VLODEC = grau & "°" & minuto & "'" & segundo & Chr(34) & " "
@@ -183,6 +186,8 @@ Partial Public Class FormMEMORIAL
         grau = Math.Abs(Fix(graus))
         minuto = Math.Abs(Fix((graus - Fix(graus)) * 60))
         segundo = Format(Math.Abs(((graus - Fix(graus)) * 60 - Fix((graus - Fix(graus)) * 60)) * 60), "00.000")
+        If Mid(segundo, 1, 2) = "60" Then segundo = "00" & Mid(segundo, 3) : minuto = minuto + 1
+        If minuto = "60" Then minuto = "0" : grau = grau + 1
         segundo = Replace(segundo, ".", ",")
         VLA = grau & "°" & minuto & "'" & segundo & Chr(34) & " S"
         VLADEC = grau & "°" & minuto & "'" & segundo & Chr(34) & " "
@@ -400,6 +405,8 @@ Partial Public Class FormMEMORIAL
         ' Unlike VLO and VLA, the decimal separator here is left as the current culture formats
         ' it.
         VLASEGC_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.000")
+        If Mid(VLASEGC_STR, 1, 2) = "60" Then VLASEGC_STR = "00" & Mid(VLASEGC_STR, 3) : VLASEG_STR = VLASEG_STR + 1
+        If VLASEG_STR = "60" Then VLASEG_STR = "0" : VLAMIN_STR = VLAMIN_STR + 1
         VCM = SINAL & VLAMIN_STR & "°" & VLASEG_STR & "'" & VLASEGC_STR & Chr(34) & " "
         VFATORESCALA = Format(LONCMC1(7), "#0.00000000")
     End Sub

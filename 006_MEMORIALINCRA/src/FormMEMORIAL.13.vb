@@ -140,14 +140,14 @@ Partial Public Class FormMEMORIAL
         If NCD = 2 Then SSS = Format(Math.Abs(SS), "00.00")
         If NCD = 3 Then SSS = Format(Math.Abs(SS), "00.000")
         If NCD = 4 Then SSS = Format(Math.Abs(SS), "00.0000")
-        ' The "60" string is matched only at zero decimals. It carries into minutes and, when
-        ' minutes reach 60, into degrees.
-        If SSS = "60" Then
-            SSS = "00"
-            MMS = Format(Math.Abs(MM + 1), "00")
+        ' Seconds that round to 60, at any number of decimals, carry into the minutes and, when
+        ' minutes reach 60, into the degrees. The parts are magnitudes, so the carry adds to them.
+        If Mid(SSS, 1, 2) = "60" Then
+            SSS = "00" & Mid(SSS, 3)
+            MMS = Format(Math.Abs(MM) + 1, "00")
             If MMS = "60" Then
                 MMS = "00"
-                GGS = Math.Abs(GG + 1)
+                GGS = Math.Abs(GG) + 1
             End If
         End If
         If NCD > -1 Then SSS = SSS + Chr(34)

@@ -211,6 +211,9 @@ Partial Public Class FormMEMORIAL
         If NCDG = 2 Then s1 = Format(Math.Abs((((t1 - Fix(t1)) * 60) - Fix((t1 - Fix(t1)) * 60)) * 60), "00.00")
         If NCDG = 3 Then s1 = Format(Math.Abs((((t1 - Fix(t1)) * 60) - Fix((t1 - Fix(t1)) * 60)) * 60), "00.000")
         If NCDG = 4 Then s1 = Format(Math.Abs((((t1 - Fix(t1)) * 60) - Fix((t1 - Fix(t1)) * 60)) * 60), "00.0000")
+        ' Seconds that round to 60 carry into the minutes, and 60 minutes into the degrees.
+        If Mid(s1, 1, 2) = "60" Then s1 = "00" & Mid(s1, 3) : g1 = g1 + 1
+        If g1 = "60" Then g1 = "0" : m1 = m1 + 1
         ' The report always shows a comma as the decimal separator.
         s1 = Replace(s1, ".", ",")
 
@@ -234,6 +237,8 @@ Partial Public Class FormMEMORIAL
         If NCDG = 2 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.00")
         If NCDG = 3 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.000")
         If NCDG = 4 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.0000")
+        If Mid(s3, 1, 2) = "60" Then s3 = "00" & Mid(s3, 3) : g2 = g2 + 1
+        If g2 = "60" Then g2 = "0" : m2 = m2 + 1
         s3 = Replace(s3, ".", ",")
 
 

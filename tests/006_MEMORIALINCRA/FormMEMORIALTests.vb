@@ -281,6 +281,17 @@ Public Class FormMEMORIALTests
     End Sub
 
     <Fact>
+    Public Sub QUADROANALITICO_SegundosGEOQueArredondamPara60_VaoParaMinutosEGraus()
+        ' Vértice 0 em 23°29'59,8" S e 45°59'59,8" W, segundos do GEO (X64) sem casas decimais.
+        GravaPontos(New Double() {397901.891, 397901.891, 398001.891, 398001.891, 397901.891}, New Double() {7400779.496, 7400879.496, 7400879.496, 7400779.496, 7400779.496})
+        Grava("X64", 0)
+        Dialogs.Answer = DialogResult.Yes
+        Abre(Sub(m) m.CMDQUADROANALITICO.PerformClick())
+        Assert.Equal("23°30'00"" S", Valor("X300"))
+        Assert.Equal("46°0'00"" W", Valor("X310"))
+    End Sub
+
+    <Fact>
     Public Sub BANCODEDADOS_AvisaEMostraFORMBD()
         Dim outros As New List(Of String)
         Abre(Sub(m)
@@ -315,6 +326,19 @@ Public Class FormMEMORIALTests
                  m.CMDSAIR.PerformClick()
              End Sub)
         Assert.Equal({"0°00'00""", "45°00'00""", "135°00'00""", "225°00'00""", "315°00'00""", "360°00'00""", "90°00'00""", "180°00'00""", "270°00'00"""}, az)
+    End Sub
+
+    <Fact>
+    Public Sub FCDEGGMS_SegundosQueArredondamPara60_VaoParaMinutosEGrausEmQualquerSinalECasas()
+        Dim t As String() = Nothing
+        Abre(Sub(m)
+                 t = {m.FCDEGGMS(-(23 + 30 / 60 + 59.7 / 3600), 0, "LAT"),
+                      m.FCDEGGMS(-(23 + 59 / 60 + 59.7 / 3600), 0, "LAT"),
+                      m.FCDEGGMS(45 + 12 / 60 + 59.996 / 3600, 2, "LON"),
+                      m.FCDEGGMS(-(59 / 60 + 59.99996 / 3600), 4, "")}
+                 m.CMDSAIR.PerformClick()
+             End Sub)
+        Assert.Equal({"23°31'00""S", "24°00'00""S", "45°13'00,00""E", "-1°00'00,0000"""}, t)
     End Sub
 
 End Class
