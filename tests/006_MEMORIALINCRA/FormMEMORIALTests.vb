@@ -341,4 +341,20 @@ Public Class FormMEMORIALTests
         Assert.Equal({"23°31'00""S", "24°00'00""S", "45°13'00,00""E", "-1°00'00,0000"""}, t)
     End Sub
 
+    <Fact>
+    Public Sub CALCULA_CONVERGENCIAX_LatitudeNorteComSegundos()
+        ' 2°30'45" N e 47°30'15" W em D.MMSS, meridiano 45 W: convergência Δλ·sen φ = -0°06'35,45".
+        Dim vcm As String = Nothing
+        Abre(Sub(m)
+                 Dim campo = Function(nome As String) GetType(FormMEMORIAL).GetField(nome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                 campo("PI").SetValue(m, 3.14159265358979)
+                 campo("VLACM").SetValue(m, 2.3045)
+                 campo("VLOCM").SetValue(m, -47.3015)
+                 GetType(FormMEMORIAL).GetMethod("CALCULA_CONVERGENCIAX", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, Nothing)
+                 vcm = CStr(campo("VCM").GetValue(m))
+                 m.CMDSAIR.PerformClick()
+             End Sub)
+        Assert.Matches("^-00°06'35[.,]45"" $", vcm)
+    End Sub
+
 End Class
