@@ -153,7 +153,7 @@ Partial Public Class FormMEMORIAL
         TERMO_XV = COEF_XV * DeltaX
         COEF_XVI = Tan(LATIRAD) / (3 * raio_primeira_vertical ^ 3 * MU) * (1 + Tan(LATIRAD) ^ 2 - e_segunda_excentricidade ^ 2 * Cos(LATIRAD) ^ 2 - 2 * e_segunda_excentricidade ^ 4 * Cos(LATIRAD) ^ 4) * 1.0E+18 / 0.9988004799360002
         TERMO_XVI = COEF_XVI * DeltaX ^ 3
-        COEF_XVII = Tan(LATIRAD) / 15 / raio_primeira_vertical ^ 5 / MU * (2 + 5 * Tan(LATIRAD) ^ 5 + 3 * Tan(LATIRAD) ^ 4) * 1.0E+30 / 0.9980015993601282
+        COEF_XVII = Tan(LATIRAD) / 15 / raio_primeira_vertical ^ 5 / MU * (2 + 5 * Tan(LATIRAD) ^ 2 + 3 * Tan(LATIRAD) ^ 4) * 1.0E+30 / 0.9980015993601282
         TERMO_XVII = COEF_XVII * DeltaX ^ 5
         Dim graus As Double
         Dim grau As String

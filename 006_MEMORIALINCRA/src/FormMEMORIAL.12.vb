@@ -91,7 +91,7 @@ Partial Public Class FormMEMORIAL
 
         ' D26 is one arc-second in degrees. Each 1.00...×1E+n factor is (1/0.9996)^k × 10^(6k) for
         ' the LP^k term, e.g. 1.000800480256128 = (1/0.9996)^2.
-        N16 = FF6 / (V7 * Math.Sin(RADIANOS(D26))) * (61 + 90 * Math.Tan(RADIANOS(FF5) * Math.Sign(FF5)) ^ 2 + 45 * Math.Tan(RADIANOS(FF5) * Math.Sign(FF5)) ^ 4 + 107 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 2 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 162 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 2 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 45 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 2 * (Math.Tan(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2) * 1.0024033635872278 * 1.0E+36
+        N16 = FF6 / (V7 * Math.Sin(RADIANOS(D26))) * (61 + 90 * Math.Tan(RADIANOS(FF5) * Math.Sign(FF5)) ^ 2 + 45 * Math.Tan(RADIANOS(FF5) * Math.Sign(FF5)) ^ 4 + 107 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 2 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 162 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 2 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 45 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 2 * (Math.Tan(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2) * 1.0024033635872278 * 1.0E+36
 
         FF7 = Math.Tan(RADIANOS(FF5) * Math.Sign(FF5))
 
@@ -104,7 +104,7 @@ Partial Public Class FormMEMORIAL
         V7 = 24 * Math.Pow(B / Math.Sqrt(1 - ((((B) ^ 2) - ((C) ^ 2)) / ((B) ^ 2)) * ((Math.Sin(RADIANOS(FF5))) ^ 2)), 4)
         D26 = 0.000277777777777777
 
-        J16 = FF7 / (V7 * Math.Sin(RADIANOS(D26))) * (5 + 3 * Math.Tan(RADIANOS(FF5) * Math.Sign(FF5)) ^ 2 + 6 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 2 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 6 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 2 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 3 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 4 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 4 - 9 * (Math.Sqrt(B ^ 2 - C ^ 2) / C ^ 2) ^ 4 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 4 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2) * 1.0016016012808964 * 1.0E+24
+        J16 = FF7 / (V7 * Math.Sin(RADIANOS(D26))) * (5 + 3 * Math.Tan(RADIANOS(FF5) * Math.Sign(FF5)) ^ 2 + 6 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 2 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 6 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 2 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2 - 3 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 4 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 4 - 9 * (Math.Sqrt(B ^ 2 - C ^ 2) / C) ^ 4 * (Math.Cos(RADIANOS(FF5) * Math.Sign(FF5))) ^ 4 * (Math.Sin(RADIANOS(FF5) * Math.Sign(FF5))) ^ 2) * 1.0016016012808964 * 1.0E+24
 
         ' Easting offset in millions of metres, so LP^6 stays small. The 1E+n factors above undo
         ' this scaling.

@@ -254,7 +254,7 @@ Partial Public Class FormMEMORIAL
     Function ATanH(ByVal value As Double) As Double
         ' This equals 0.5·ln((1+x)/(1−x)) and needs |value| < 1. That holds here because the
         ' argument is the eccentricity times the sine of the latitude.
-        Return Math.Log((1 / value + 1) / (1 / value - 1)) / 2
+        Return Math.Log((1 + value) / (1 - value)) / 2
     End Function
 
 End Class
