@@ -65,9 +65,9 @@ Partial Public Class FormMEMORIAL
         DPHI2 = 1 / D_AE1 * (XINCN / 0.9996 + D_AN1 * Math.Sin(2 * RADIANOS(DLAMR2)) - D_AF1 * Math.Sin(4 * RADIANOS(DLAMR2)) + D_AO1 * Math.Sin(6 * RADIANOS(DLAMR2)) - D_AP1 * Math.Sin(8 * RADIANOS(DLAMR2)) + D_AQ1 * Math.Sin(10 * RADIANOS(DLAMR2)))
         DPHI2 = 1 / D_AE1 * (XINCN / 0.9996 + D_AN1 * Math.Sin(2 * RADIANOS(DPHI2)) - D_AF1 * Math.Sin(4 * RADIANOS(DPHI2)) + D_AO1 * Math.Sin(6 * RADIANOS(DPHI2)) - D_AP1 * Math.Sin(8 * RADIANOS(DPHI2)) + D_AQ1 * Math.Sin(10 * RADIANOS(DPHI2)))
         '*** Cálculo do termo B
-        D_AL1 = Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (720 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 6) * Math.Sin(RADIANOS(0.000277777777777777))) * ((61 + 90 * (Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2 + 45 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 4) + 107 * ((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2))) ^ 2 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2) - 162 * ((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2))) ^ 2 * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2) - 45 * ((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2))) ^ 2 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2) * ((Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2))) * 1.0024033635872278 * 1.0E+36 'Parcela de Correção de Latitude
+        D_AL1 = Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (720 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 6) * Math.Sin(RADIANOS(0.000277777777777777))) * ((61 + 90 * (Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2 + 45 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 4) + 107 * ((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE)) ^ 2 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2) - 162 * ((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE)) ^ 2 * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2) - 45 * ((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE)) ^ 2 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2) * ((Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2))) * 1.0024033635872278 * 1.0E+36 'Parcela de Correção de Latitude
         D_AH1 = Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (2 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 2) * Math.Sin(RADIANOS(0.000277777777777777))) * (1 + (((XA ^ 2 - XE ^ 2) / (XE ^ 2)) * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2))) * 1.000800480256128 * 1.0E+12 'Termo A 
-        D_AI1 = Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (24 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 4) * Math.Sin(RADIANOS(0.000277777777777777))) * (5 + (3 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2)) + (6 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2)))) ^ 2 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2)) - (6 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2)))) ^ 2 * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2)) - (3 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2)))) ^ 4 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 4)) - (9 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / (XE ^ 2)))) ^ 4 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 4) * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2))) * 1.0016016012808964 * 1.0E+24 'Termo E
+        D_AI1 = Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (24 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 4) * Math.Sin(RADIANOS(0.000277777777777777))) * (5 + (3 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2)) + (6 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE))) ^ 2 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2)) - (6 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE))) ^ 2 * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2)) - (3 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE))) ^ 4 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 4)) - (9 * (((Math.Sqrt(XA ^ 2 - (XE ^ 2)) / XE))) ^ 4 * ((Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 4) * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2))) * 1.0016016012808964 * 1.0E+24 'Termo E
         DLAMZ = 0.000001 * XINCE
         ' Takes latitude in seconds minus the easting corrections, then converts back to degrees.
         ' For example, DPHI2 = 23 with corrections totalling 30" gives about 22.99167.
@@ -140,14 +140,14 @@ Partial Public Class FormMEMORIAL
         If NCD = 2 Then SSS = Format(Math.Abs(SS), "00.00")
         If NCD = 3 Then SSS = Format(Math.Abs(SS), "00.000")
         If NCD = 4 Then SSS = Format(Math.Abs(SS), "00.0000")
-        ' The "60" string is matched only at zero decimals. It carries into minutes and, when
-        ' minutes reach 60, into degrees.
-        If SSS = "60" Then
-            SSS = "00"
-            MMS = Format(Math.Abs(MM + 1), "00")
+        ' Seconds that round to 60, at any number of decimals, carry into the minutes and, when
+        ' minutes reach 60, into the degrees. The parts are magnitudes, so the carry adds to them.
+        If Mid(SSS, 1, 2) = "60" Then
+            SSS = "00" & Mid(SSS, 3)
+            MMS = Format(Math.Abs(MM) + 1, "00")
             If MMS = "60" Then
                 MMS = "00"
-                GGS = Math.Abs(GG + 1)
+                GGS = Math.Abs(GG) + 1
             End If
         End If
         If NCD > -1 Then SSS = SSS + Chr(34)
