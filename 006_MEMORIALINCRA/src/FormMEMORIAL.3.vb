@@ -225,6 +225,17 @@ Partial Class FormMEMORIAL
     End Sub
 
     Private Sub CMDABRIRDADOS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMDABRIRDADOS.Click
+        OpenFileDialog1.CheckFileExists = True
+        OpenFileDialog1.ReadOnlyChecked = True
+        OpenFileDialog1.Title = "Selecione Arquivo de Memorial INCRA.."
+        OpenFileDialog1.FileName = XARQM
+
+        OpenFileDialog1.DefaultExt = "MEM"
+        OpenFileDialog1.Filter = "Arquivo de Memorial INCRA (*.MEM) |*.MEM"
+        ' A cancel returns before anything below, so the fields, XTIPO and the registry stay as
+        ' they were.
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+
         ' Each action button sets a code in XTIPO, saves settings with GR_VAR_REGX and closes the
         ' form.
         XTIPO = 1
@@ -247,16 +258,6 @@ Partial Class FormMEMORIAL
         Next
         K_MEMREG.Close()
 
-        OpenFileDialog1.CheckFileExists = True
-        OpenFileDialog1.ReadOnlyChecked = True
-        OpenFileDialog1.Title = "Selecione Arquivo de Memorial INCRA.."
-        OpenFileDialog1.FileName = XARQM
-
-        OpenFileDialog1.DefaultExt = "MEM"
-        OpenFileDialog1.Filter = "Arquivo de Memorial INCRA (*.MEM) |*.MEM"
-        ' The dialog result is not used. After a cancel, FileName still holds the preset XARQM and
-        ' LER_DADOSX reads that file.
-        OpenFileDialog1.ShowDialog()
         XARQM = OpenFileDialog1.FileName
         Text = "MEMORIAL INCRA * " + XARQM
         Call LER_DADOSX()
@@ -303,8 +304,8 @@ Partial Class FormMEMORIAL
         SaveFileDialog1.Title = "Selecione Arquivo de Memorial..."
         SaveFileDialog1.Filter = "Arquivo de Memorial (*.MEM) |*.MEM"
         SaveFileDialog1.FileName = XARQM
-        ' As with opening, a cancel keeps the preset XARQM, and GRAVAR_DADOSX writes to it.
-        SaveFileDialog1.ShowDialog()
+        ' A cancel leaves XARQM and its file as they were.
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         XARQM = SaveFileDialog1.FileName
         Text = "MEMORIAL INCRA * " + XARQM
         GRAVAR_DADOSX()

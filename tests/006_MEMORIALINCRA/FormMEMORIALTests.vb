@@ -208,6 +208,26 @@ Public Class FormMEMORIALTests
         Assert.Equal(antes, depois)
     End Sub
 
+    <Theory>
+    <InlineData("CMDABRIRDADOS")>
+    <InlineData("CMDSALVARDADOS")>
+    Public Sub ABRIR_E_SALVARDADOS_Cancelar_DeixaArquivoERegistroComoEstavam(botao As String)
+        Dim arq = Mem("00**"), texto = IO.File.ReadAllText(arq)
+        GravaPontos()
+        Grava("VXARQM", arq, "YHH1", "ULTIMO")
+        Dim depois As String = ""
+        Abre(Sub(m)
+                 m.TXTIMOVEL.Text = "EDITADO"
+                 CType(m.Controls.Find(botao, True).Single(), Button).PerformClick()
+                 depois = String.Join("|", m.TXTIMOVEL.Text, Valor("VXTIPO"), Valor("YHH1"))
+                 m.CMDSAIR.PerformClick()
+             End Sub,
+             Sub(f) CType(f.CancelButton, Button).PerformClick())
+        Assert.Equal("EDITADO|0|ULTIMO", depois)
+        Assert.Equal(texto, IO.File.ReadAllText(arq))
+        Assert.Empty(Dialogs.Messages)
+    End Sub
+
     <Fact>
     Public Sub EditarPontos_ECombos_MudamALista()
         GravaPontos()
