@@ -144,47 +144,47 @@ Partial Public Class FormMEMORIAL
     ''' outcomes apart.
     ''' </summary>
     Private Sub VERIFICADADOSX()
-        If IsNothing(TXTIMOVEL.Text) Then
+        If TXTIMOVEL.Text = "" Then
             TXTIMOVEL.Focus()
             MsgBox("*** Informe o Imovel. ***")
         Else
-            If IsNothing(TXTPROPRIETARIO.Text) Then
+            If TXTPROPRIETARIO.Text = "" Then
                 TXTPROPRIETARIO.Focus()
                 MsgBox("*** Informe o Proprietario. ***")
             Else
-                If IsNothing(TXTMUNICIPIO.Text) Then
+                If TXTMUNICIPIO.Text = "" Then
                     TXTMUNICIPIO.Focus()
                     MsgBox("*** Informe o Municipio. ***")
                 Else
-                    If IsNothing(TXTESTADO.Text) Then
+                    If TXTESTADO.Text = "" Then
                         TXTESTADO.Focus()
                         MsgBox("*** Informe o Estado. ***")
                     Else
-                        If IsNothing(TXTCOMARCA.Text) Then
+                        If TXTCOMARCA.Text = "" Then
                             TXTCOMARCA.Focus()
                             MsgBox("*** Informe a Gleba. ***")
                         Else
-                            If IsNothing(TXTMATRICULA.Text) Then
+                            If TXTMATRICULA.Text = "" Then
                                 TXTMATRICULA.Focus()
                                 MsgBox("*** Informe a Matricula. ***")
                             Else
-                                If IsNothing(ComboBox4.Text) Then
+                                If ComboBox4.Text = "" Then
                                     ComboBox4.Focus()
                                     MsgBox("*** Selecione um MERIDIANO. ***")
                                 Else
-                                    If IsNothing(ComboBox3.Text) Then
+                                    If ComboBox3.Text = "" Then
                                         ComboBox3.Focus()
                                         MsgBox("*** Selecione um HEMISFERIO. ***")
                                     Else
-                                        If IsNothing(ComboBox5.Text) Then
+                                        If ComboBox5.Text = "" Then
                                             ComboBox5.Focus()
                                             MsgBox("*** Selecione uma ESCALA. ***")
                                         Else
-                                            If IsNothing(ComboBox6.Text) Then
+                                            If ComboBox6.Text = "" Then
                                                 ComboBox6.Focus()
                                                 MsgBox("*** Selecione um FORMATO. ***")
                                             Else
-                                                If IsNothing(ComboBox7.Text) Then
+                                                If ComboBox7.Text = "" Then
                                                     ComboBox7.Focus()
                                                     MsgBox("*** Selecione um DATUM. ***")
                                                 Else

@@ -39,13 +39,15 @@ Public Class FormMEMORIALTests
     End Sub
 
     ''' <summary>
-    ''' Pontos no registro como LE_VAR_REGX os lê; o último repete o primeiro (polígono fechado) e a
-    ''' distância de cada ponto é a do lado que chega nele. Sem coordenadas: quadrado de 100 m em UTM.
+    ''' Pontos no registro como LE_VAR_REGX os lê, com os campos que VERIFICADADOSX pede; o último
+    ''' repete o primeiro (polígono fechado) e a distância de cada ponto é a do lado que chega nele.
+    ''' Sem coordenadas: quadrado de 100 m em UTM.
     ''' </summary>
     Private Shared Sub GravaPontos(Optional e As Double() = Nothing, Optional n As Double() = Nothing)
         If e Is Nothing Then e = {300000, 300000, 300100, 300100, 300000}
         If n Is Nothing Then n = {7400000, 7400100, 7400100, 7400000, 7400000}
         Grava("X01", "1234", "X02", "FAZENDA REGISTRO", "X20", e.Length)
+        Grava("X03", "FULANO", "X04", "BRASILIA", "X05", "DF", "X06", "GLEBA 1", "X07", "M-99")
         For i As Integer = 0 To e.Length - 1
             Grava("X21" & i, CStr(i + 1), "X22" & i, "ABCDM" & (i Mod (e.Length - 1) + 1), "X23" & i, If(i = 0, "0", "100"),
                   "X25" & i, e(i).ToString("F3", Globalization.CultureInfo.InvariantCulture),
@@ -298,6 +300,20 @@ Public Class FormMEMORIALTests
             Assert.Equal("", Valor("X85"))
             Assert.Equal("", Valor("X400"))
         End If
+    End Sub
+
+    <Fact>
+    Public Sub VERIFICADADOSX_CampoEmBranco_AvisaENaoFecha()
+        GravaPontos()
+        Grava("X03", "")
+        Dim xtipo As String = ""
+        Abre(Sub(m)
+                 m.CMDQUADROANALITICO.PerformClick()
+                 xtipo = Valor("VXTIPO")
+                 m.CMDSAIR.PerformClick()
+             End Sub)
+        Assert.Equal("*** Informe o Proprietario. ***", Dialogs.Messages.Single())
+        Assert.Equal("0", xtipo)
     End Sub
 
     <Fact>
