@@ -73,12 +73,10 @@ Partial Public Class FormMEMORIAL
             If I = 0 Then
                 H1 = "            Inicia-se a descrição deste perímetro no vértice " & XPONTO(I) & ", "
                 PrintLine(3, H1)
-                ' FormatNumber groups digits in the current culture. The three Replace calls swap
-                ' "." and "," through ":" to reach Brazilian style. For example, with ","
-                ' grouping, 7456123.4567 and NCDC = 3 gives "7,456,123.457" and then
-                ' "7.456.123,457". The swap inverts whatever the culture produced.
-                B3 = Replace(Replace(Replace(FormatNumber(XCOORDY(I), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
-                B4 = Replace(Replace(Replace(FormatNumber(XCOORDX(I), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
+                ' CONVSTRMIL reads the stored dot-decimal text and writes Brazilian style whatever
+                ' the culture. For example, 7456123.4567 and NCDC = 3 gives "7.456.123,457".
+                B3 = CONVSTRMIL(XCOORDY(I), NCDC)
+                B4 = CONVSTRMIL(XCOORDX(I), NCDC)
                 H1 = "de coordenadas N " & B3 & "m e E " & B4 & "m, "
                 PrintLine(3, H1)
                 H1 = "situado " & XSITUACAO(I) & "; "
@@ -89,17 +87,17 @@ Partial Public Class FormMEMORIAL
             If Val(XRAIO(I)) = 0 Then
                 X1 = ""
             Else
-                B1 = Replace(Replace(Replace(FormatNumber(XRAIO(I), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
+                B1 = CONVSTRMIL(XRAIO(I), NCDD)
                 X1 = "em curva com raio de " & B1 & "m"
             End If
             If I > 0 And I < (XNPT - 1) Then
                 H5 = "deste segue " & XCONFRONTA(I - 1) & ", "
                 PrintLine(3, H5)
-                B2 = Replace(Replace(Replace(FormatNumber(XDISTANCIA(I), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
+                B2 = CONVSTRMIL(XDISTANCIA(I), NCDD)
                 H4 = "com azimute " & XAZIMUTE(I) & " e distância de " & B2 & "m " & X1 & " até o vértice " & XPONTO(I) & ", "
                 PrintLine(3, H4)
-                B3 = Replace(Replace(Replace(FormatNumber(XCOORDY(I), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
-                B4 = Replace(Replace(Replace(FormatNumber(XCOORDX(I), NCDC, , , True), ".", ":"), ",", "."), ":", ",")
+                B3 = CONVSTRMIL(XCOORDY(I), NCDC)
+                B4 = CONVSTRMIL(XCOORDX(I), NCDC)
                 H5 = "de coordenadas N " & B3 & "m e E " & B4 & "m, "
                 PrintLine(3, H5)
                 H6 = "situado " & XSITUACAO(I) & "; "
@@ -108,7 +106,7 @@ Partial Public Class FormMEMORIAL
             If I = (XNPT - 1) Then
                 H5 = "deste segue " & XCONFRONTA(I - 1) & ", "
                 PrintLine(3, H5)
-                B2 = Replace(Replace(Replace(FormatNumber(XDISTANCIA(I), NCDD, , , True), ".", ":"), ",", "."), ":", ",")
+                B2 = CONVSTRMIL(XDISTANCIA(I), NCDD)
                 H4 = "com azimute " & XAZIMUTE(I) & " e distância de " & B2 & "m " & X1 & " até o vértice " & XPONTO(I) & ", "
                 PrintLine(3, H4)
             End If

@@ -179,7 +179,7 @@ Partial Public Class FormMEMORIAL
         If XNPT <= 0 Then Exit Sub
         Dim XD As Double = 0.0#
         For I = 0 To XNPT - 1
-            XD = XD + FormatNumber(XDISTANCIA(I), NCDD)
+            XD = XD + FormatNumber(Val(XDISTANCIA(I)), NCDD)
         Next
         XPERIMETRO = XD
     End Sub 'SUBROTINA PARA CÁLCULO DO PERIMETRO 

@@ -316,6 +316,33 @@ Public Class FormMEMORIALTests
         Assert.Equal("0", xtipo)
     End Sub
 
+    ''' <summary>
+    ''' O memorial .TXT ao lado do .MEM (CMDGERARMEMORIALTXT_Click, que nenhum botão chama), gerado
+    ''' sob a cultura dada; o Notepad que ele abre no fim não existe aqui.
+    ''' </summary>
+    <Theory>
+    <InlineData("pt-BR")>
+    <InlineData("en-US")>
+    Public Sub GERARMEMORIALTXT_SeparadoresBrasileirosEmQualquerCultura(cultura As String)
+        GravaPontos()
+        Grava("X231", "100.25")
+        Dim arq = IO.Path.Combine(Pasta, "T.MEM")
+        IO.File.WriteAllText(arq, "")
+        Grava("VXARQM", arq)
+        Abre(Sub(m)
+                 Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(cultura)
+                 Try
+                     GetType(FormMEMORIAL).GetMethod("CMDGERARMEMORIALTXT_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, {Nothing, EventArgs.Empty})
+                 Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is IO.FileNotFoundException
+                 End Try
+                 m.CMDSAIR.PerformClick()
+             End Sub)
+        Dim txt = IO.File.ReadAllText(IO.Path.Combine(Pasta, "T-MEMORIAL.TXT"))
+        Assert.Contains("de coordenadas N 7.400.000,000m e E 300.000,000m, ", txt)
+        Assert.Contains("distância de 100,25m ", txt)
+        Assert.Matches("Perímetro \(m\): 400[.,]25\r?\n", txt)
+    End Sub
+
     <Fact>
     Public Sub BANCODEDADOS_AvisaEMostraFORMBD()
         Dim outros As New List(Of String)
