@@ -179,6 +179,7 @@ Partial Class FormMEMORIAL
             FLAGOK = True
         'ERRO
         Catch
+            If Not IsNothing(K_MEMREG) Then K_MEMREG.Close()
             Dim K_MEM As RegistryKey
             K_MEM = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Valnero", True)
             K_MEM.DeleteSubKeyTree("MEMORIALINCRA") ' Se nao funcionar essa "LINHA" apague manualmente a chave

@@ -39,7 +39,8 @@ Partial Public Class FormMEMORIAL
                 Try
                     CALCULA_LOCAL()
                     CALCULA_LOCAL_SGL()
-                Catch
+                Catch ex As Exception
+                    MsgBox("*** ERRO NO CÁLCULO DAS COORDENADAS LOCAIS! *** " & ex.Message, vbExclamation)
                 End Try
             End If
         End If
@@ -195,23 +196,25 @@ Partial Public Class FormMEMORIAL
         ' File number 2 is held open while the format-specific reader runs. That reader continues
         ' from the second line, because the first line has already been consumed here.
         FileOpen(2, XARQM, OpenMode.Input)
-        X01 = LineInput(2)
+        Try
+            X01 = LineInput(2)
 
-        ' The first four characters of the first line choose the format: "00**" and "00-*" mark
-        ' the two newer layouts, and anything else, including a short or empty line, is read as
-        ' the old layout.
-        If Mid(X01, 1, 4) = "00**" Then
-            LER_DADOSX_NOVO2()
-        ElseIf Mid(X01, 1, 4) = "00-*" Then
-            LER_DADOSX_NOVO1()
-        Else
-            ' In the old layout, the identification code is the first line from its fourth
-            ' character on. For example, "01 1234" gives "1234".
-            TXTCODIGO.Text = Mid(X01, 4)
-            LER_DADOSX_VELHO()
-        End If
-
-        FileClose(2)
+            ' The first four characters of the first line choose the format: "00**" and "00-*"
+            ' mark the two newer layouts, and anything else, including a short or empty line, is
+            ' read as the old layout.
+            If Mid(X01, 1, 4) = "00**" Then
+                LER_DADOSX_NOVO2()
+            ElseIf Mid(X01, 1, 4) = "00-*" Then
+                LER_DADOSX_NOVO1()
+            Else
+                ' In the old layout, the identification code is the first line from its fourth
+                ' character on. For example, "01 1234" gives "1234".
+                TXTCODIGO.Text = Mid(X01, 4)
+                LER_DADOSX_VELHO()
+            End If
+        Finally
+            FileClose(2)
+        End Try
     End Sub 'SUBROTINA PARA LER ARQUIVO NO FORMATO REGX
 
 End Class
