@@ -39,13 +39,15 @@ Public Class FormMEMORIALTests
     End Sub
 
     ''' <summary>
-    ''' Pontos no registro como LE_VAR_REGX os lê; o último repete o primeiro (polígono fechado) e a
-    ''' distância de cada ponto é a do lado que chega nele. Sem coordenadas: quadrado de 100 m em UTM.
+    ''' Pontos no registro como LE_VAR_REGX os lê, com os campos que VERIFICADADOSX pede; o último
+    ''' repete o primeiro (polígono fechado) e a distância de cada ponto é a do lado que chega nele.
+    ''' Sem coordenadas: quadrado de 100 m em UTM.
     ''' </summary>
     Private Shared Sub GravaPontos(Optional e As Double() = Nothing, Optional n As Double() = Nothing)
         If e Is Nothing Then e = {300000, 300000, 300100, 300100, 300000}
         If n Is Nothing Then n = {7400000, 7400100, 7400100, 7400000, 7400000}
         Grava("X01", "1234", "X02", "FAZENDA REGISTRO", "X20", e.Length)
+        Grava("X03", "FULANO", "X04", "BRASILIA", "X05", "DF", "X06", "GLEBA 1", "X07", "M-99")
         For i As Integer = 0 To e.Length - 1
             Grava("X21" & i, CStr(i + 1), "X22" & i, "ABCDM" & (i Mod (e.Length - 1) + 1), "X23" & i, If(i = 0, "0", "100"),
                   "X25" & i, e(i).ToString("F3", Globalization.CultureInfo.InvariantCulture),
@@ -208,6 +210,26 @@ Public Class FormMEMORIALTests
         Assert.Equal(antes, depois)
     End Sub
 
+    <Theory>
+    <InlineData("CMDABRIRDADOS")>
+    <InlineData("CMDSALVARDADOS")>
+    Public Sub ABRIR_E_SALVARDADOS_Cancelar_DeixaArquivoERegistroComoEstavam(botao As String)
+        Dim arq = Mem("00**"), texto = IO.File.ReadAllText(arq)
+        GravaPontos()
+        Grava("VXARQM", arq, "YHH1", "ULTIMO")
+        Dim depois As String = ""
+        Abre(Sub(m)
+                 m.TXTIMOVEL.Text = "EDITADO"
+                 CType(m.Controls.Find(botao, True).Single(), Button).PerformClick()
+                 depois = String.Join("|", m.TXTIMOVEL.Text, Valor("VXTIPO"), Valor("YHH1"))
+                 m.CMDSAIR.PerformClick()
+             End Sub,
+             Sub(f) CType(f.CancelButton, Button).PerformClick())
+        Assert.Equal("EDITADO|0|ULTIMO", depois)
+        Assert.Equal(texto, IO.File.ReadAllText(arq))
+        Assert.Empty(Dialogs.Messages)
+    End Sub
+
     <Fact>
     Public Sub EditarPontos_ECombos_MudamALista()
         GravaPontos()
@@ -289,6 +311,47 @@ Public Class FormMEMORIALTests
         Abre(Sub(m) m.CMDQUADROANALITICO.PerformClick())
         Assert.Equal("23°30'00"" S", Valor("X300"))
         Assert.Equal("46°0'00"" W", Valor("X310"))
+    End Sub
+
+    <Fact>
+    Public Sub VERIFICADADOSX_CampoEmBranco_AvisaENaoFecha()
+        GravaPontos()
+        Grava("X03", "")
+        Dim xtipo As String = ""
+        Abre(Sub(m)
+                 m.CMDQUADROANALITICO.PerformClick()
+                 xtipo = Valor("VXTIPO")
+                 m.CMDSAIR.PerformClick()
+             End Sub)
+        Assert.Equal("*** Informe o Proprietario. ***", Dialogs.Messages.Single())
+        Assert.Equal("0", xtipo)
+    End Sub
+
+    ''' <summary>
+    ''' O memorial .TXT ao lado do .MEM (CMDGERARMEMORIALTXT_Click, que nenhum botão chama), gerado
+    ''' sob a cultura dada; o Notepad que ele abre no fim não existe aqui.
+    ''' </summary>
+    <Theory>
+    <InlineData("pt-BR")>
+    <InlineData("en-US")>
+    Public Sub GERARMEMORIALTXT_SeparadoresBrasileirosEmQualquerCultura(cultura As String)
+        GravaPontos()
+        Grava("X231", "100.25")
+        Dim arq = IO.Path.Combine(Pasta, "T.MEM")
+        IO.File.WriteAllText(arq, "")
+        Grava("VXARQM", arq)
+        Abre(Sub(m)
+                 Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(cultura)
+                 Try
+                     GetType(FormMEMORIAL).GetMethod("CMDGERARMEMORIALTXT_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, {Nothing, EventArgs.Empty})
+                 Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is IO.FileNotFoundException
+                 End Try
+                 m.CMDSAIR.PerformClick()
+             End Sub)
+        Dim txt = IO.File.ReadAllText(IO.Path.Combine(Pasta, "T-MEMORIAL.TXT"))
+        Assert.Contains("de coordenadas N 7.400.000,000m e E 300.000,000m, ", txt)
+        Assert.Contains("distância de 100,25m ", txt)
+        Assert.Matches("Perímetro \(m\): 400[.,]25\r?\n", txt)
     End Sub
 
     <Fact>
