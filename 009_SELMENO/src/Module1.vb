@@ -65,17 +65,17 @@ Public Module Module1
         ' Nothing also compares equal to "" in Visual Basic, so a null input returns an empty
         ' string instead of failing.
         If Numero = "" Then Return ""
-        Dim Tmanho, Tindex As Integer
-        Dim Tnumero As String = ""
-        Tmanho = Len(Numero)
+        Dim Tamanho, I As Integer
+        Dim NewNumero As String = ""
+        Tamanho = Len(Numero)
         ' Mid is 1-based, so the loop runs from 1 through Len inclusive.
-        For Tindex = 1 To Tmanho
+        For I = 1 To Tamanho
             ' Only ASCII codes 48 to 57 ('0' to '9') are kept, so other Unicode digits are dropped
             ' too. For example, "12.345.678/0001-90" becomes "12345678000190", and text with no
             ' digits gives "".
-            If Asc(Mid(Numero, Tindex, 1)) >= 48 And Asc(Mid(Numero, Tindex, 1)) <= 57 Then Tnumero = Tnumero & Mid(Numero, Tindex, 1)
+            If Asc(Mid(Numero, I, 1)) >= 48 And Asc(Mid(Numero, I, 1)) <= 57 Then NewNumero = NewNumero & Mid(Numero, I, 1)
         Next
-        Return Tnumero
+        Return NewNumero
 
     End Function
 
