@@ -57,11 +57,11 @@ Public Class FormPARCELASIGEF
             Dim processInf As New System.Diagnostics.ProcessStartInfo
 
             'configura o nome do ficheiro
-            Dim DIRCSV As String = ModMEMORIALINCRA.XDRV + "SIGEF\CONSULTASIGEF.EXE"
+            Dim DIREXE As String = ModMEMORIALINCRA.XDRV + "SIGEF\CONSULTASIGEF.EXE"
 
 
             'abre o executavel
-            processInf.FileName = DIRCSV
+            processInf.FileName = DIREXE
 
             processInf.Arguments = ModMEMORIALINCRA.XCODIGO
             ' "runas" asks Windows for elevation. A declined prompt throws and lands in the Catch,

@@ -17,11 +17,11 @@ Public Class FormPARCELASIGEFCSV
             Dim processInf As New System.Diagnostics.ProcessStartInfo
 
             'configura o nome do ficheiro
-            Dim DIRCSV As String = ModMEMORIALINCRA.XDRV + "SIGEF\CONSULTASIGEF.EXE"
+            Dim DIREXE As String = ModMEMORIALINCRA.XDRV + "SIGEF\CONSULTASIGEF.EXE"
 
 
             'abre o executavel
-            processInf.FileName = DIRCSV
+            processInf.FileName = DIREXE
 
             ' The code comes from XCODIGO, not the text box, so edits typed here are ignored.
             processInf.Arguments = ModMEMORIALINCRA.XCODIGO
