@@ -1242,7 +1242,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     <LispFunction("FCDATUM")> _
-    Public Function FCADTUM(ByVal rbfArgs As ResultBuffer) As ResultBuffer
+    Public Function FCDATUM(ByVal rbfArgs As ResultBuffer) As ResultBuffer
         ' Arguments are source and target datum index, latitude and longitude in decimal
         ' degrees, and height. Returns the shifted latitude, longitude and height.
         Dim a As Array = rbfArgs.AsArray
@@ -1505,7 +1505,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     <LispFunction("FCDATUM2X")> _
-    Public Function FCADTUM2(ByVal rbfArgs As ResultBuffer) As ResultBuffer
+    Public Function FCDATUM2X(ByVal rbfArgs As ResultBuffer) As ResultBuffer
         ' Same arguments and results as FCDATUM, but uses the explicit pair table in
         ' CONV_DATUM2X.
         Dim a As Array = rbfArgs.AsArray
@@ -1727,7 +1727,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     <LispFunction("FCDATUM2")> _
-    Public Function FCADTUM3(ByVal rbfArgs As ResultBuffer) As ResultBuffer
+    Public Function FCDATUM2(ByVal rbfArgs As ResultBuffer) As ResultBuffer
         ' Same arguments and results as FCDATUM, converted through Earth-centred coordinates
         ' in CONV_DATUM2. Accepts indices 0 to 5.
         Dim a As Array = rbfArgs.AsArray

@@ -91,23 +91,23 @@ Public Class FCDATUMNET3Tests
     <Fact>
     Public Sub FCDATUM_ShiftsByTensOfMetres_AndBack()
         Dim c As New FCDATUMNET3.ClassFCDATUM()
-        Dim r = Values(c.FCADTUM(Args(0S, 3S, -23.5, -46.6, 800.0)))
+        Dim r = Values(c.FCDATUM(Args(0S, 3S, -23.5, -46.6, 800.0)))
         Assert.InRange(Metres(-23.5, -46.6, r(0), r(1)), 50.0, 80.0)
         Assert.InRange(r(2), 790.0, 810.0)
-        Dim back = Values(c.FCADTUM(Args(3S, 0S, r(0), r(1), r(2))))
+        Dim back = Values(c.FCDATUM(Args(3S, 0S, r(0), r(1), r(2))))
         Assert.InRange(Metres(-23.5, -46.6, back(0), back(1)), 0.0, 0.1)
     End Sub
 
     <Fact>
     Public Sub FCDATUM2X_ShiftsByTensOfMetres()
-        Dim r = Values(New FCDATUMNET3.ClassFCDATUM().FCADTUM2(Args(0S, 3S, -23.5, -46.6, 800.0)))
+        Dim r = Values(New FCDATUMNET3.ClassFCDATUM().FCDATUM2X(Args(0S, 3S, -23.5, -46.6, 800.0)))
         Assert.InRange(Metres(-23.5, -46.6, r(0), r(1)), 50.0, 80.0)
         Assert.InRange(r(2), 790.0, 810.0)
     End Sub
 
     <Fact>
     Public Sub FCDATUM2_ShiftsByTensOfMetres_KeepsTheHeight()
-        Dim r = Values(New FCDATUMNET3.ClassFCDATUM().FCADTUM3(Args(0S, 3S, -23.5, -46.6, 800.0)))
+        Dim r = Values(New FCDATUMNET3.ClassFCDATUM().FCDATUM2(Args(0S, 3S, -23.5, -46.6, 800.0)))
         Assert.InRange(Metres(-23.5, -46.6, r(0), r(1)), 50.0, 80.0)
         Assert.Equal(800.0, r(2))
     End Sub
@@ -121,7 +121,7 @@ Public Class FCDATUMNET3Tests
         ' The If chains leave the axes at zero: NaN.
         Assert.True(Values(c.FCGEORTM(Args(9S, -23.5, -46.6, 47S, "S", "W"))).All(Function(v) Double.IsNaN(v)))
         ' A pair outside the table has no translation: the point comes back unchanged.
-        Assert.Equal({-23.5, -46.6, 800.0}, Values(c.FCADTUM2(Args(0S, 9S, -23.5, -46.6, 800.0))))
+        Assert.Equal({-23.5, -46.6, 800.0}, Values(c.FCDATUM2X(Args(0S, 9S, -23.5, -46.6, 800.0))))
     End Sub
 
     <Fact>
