@@ -621,7 +621,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     Private Sub CONV_UTMGEO2(ByVal XIDATUM As Integer, ByVal XUTME As Double, ByVal XUTMN As Double, ByVal XMC As Integer, ByVal XNS As String, ByVal XEW As String)
-        Dim FE, A, DEC, BT1, BT2, BT3, BT4, BT5, BT6, BT7, PB, PA, E, N0, K, n, E2, CSI As Double
+        Dim FE, A, BT1, BT2, BT3, BT4, BT5, BT6, BT7, PB, PA, E, N0, K, n, E2, CSI As Double
         Dim DT0, TAU1, SIG1, FT1, DT1, TAU2, SIG2, FT2, DT2, TAU3, ETA, SIG3, FT3, DT3, TAU4, SIG4, FT4, DT4, TAU5, SIG5, FT5 As Double
         Dim CSI1, DT5, TAU6, SIG6, FT6, DT6, TAU7, ETA1, TAUL, LBD, TAU0, SIG0, FT0 As Double
         Dim LATGMSX, LONGMSX As String
@@ -796,10 +796,8 @@ Public Class ClassFCDATUM
         LONGMSX = LOND & "°" & LONM & "'" & LONS.ToString("F5") & """"
 
         ' Only the decimal values leave this routine, through VVLONDEC and VVLATDEC.
-        DEC = LONDEC
-        VVLONDEC = DEC
-        DEC = LATDEC
-        VVLATDEC = DEC
+        VVLONDEC = LONDEC
+        VVLATDEC = LATDEC
     End Sub
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -2233,19 +2231,17 @@ Public Class ClassFCDATUM
         ' Arguments are an angle in decimal degrees and a type: "LAT", "LON", or anything else
         ' for a signed plain angle. Returns text with seconds to three decimals in the current
         ' culture's format. Minutes are not zero-padded.
-        Dim ANG As Double
         Dim a As Array = rbfArgs.AsArray
         Dim argVaR As TypedValue = a.GetValue(0)
         Dim GR, MN, SG As Double
-        Dim HEMI, RET As String
+        Dim HEMI As String
         Dim ANGD As Double
         Dim TIPO, GMS, GRS, MINS, SEGS As String
 
-        ANG = argVaR.Value
+        ANGD = argVaR.Value
         Dim argVaR1 As TypedValue = a.GetValue(1)
         TIPO = argVaR1.Value
 
-        ANGD = ANG
         ' Fix truncates toward zero, so GR, MN and SG share the sign of the angle. Their
         ' magnitudes are printed and the sign goes into HEMI, so -23.5 as "LAT" prints as
         ' 23°30'00.000"S.
@@ -2278,15 +2274,14 @@ Public Class ClassFCDATUM
                 GMS = HEMI & GRS & "°" & MINS & "'" & SEGS & """"
         End Select
 
-        RET = GMS
-        Return RET
+        Return GMS
     End Function
 
     ''' <summary>
     ''' Unpacks D.MMSS into decimal degrees: 10.3030 becomes 10 + 30/60 + 30/3600 = 10.508333.
     ''' </summary>
     Public Function GMSDEG(ByVal AngGMS As Double) As Double
-        Dim W, G, ANGDEC, M As Double
+        Dim W, G, M As Double
         Dim PI As Double = 4 * Math.Atan(1)
         Dim S As Double
         ' The sign is taken off first so that Fix and the digit split work on the magnitude.
@@ -2300,8 +2295,7 @@ Public Class ClassFCDATUM
         W = Math.Round((W - G) * 100, 10)
         M = Fix(W)
         S = (W - M) * 100
-        ANGDEC = (G + M / 60 + S / 3600) * SINAL
-        Return ANGDEC
+        Return (G + M / 60 + S / 3600) * SINAL
     End Function
 
     ''' <summary>
@@ -2309,7 +2303,7 @@ Public Class ClassFCDATUM
     ''' input is rounded to 9 places and the minutes to 7.
     ''' </summary>
     Public Function DEGGMS(ByVal AngDeg As Double) As Double
-        Dim W, ANGGMS, G, M, PI, S As Double
+        Dim W, G, M, PI, S As Double
         Dim SINAL As Integer = Math.Sign(AngDeg)
         AngDeg *= SINAL
         PI = 4 * Math.Atan(1)
@@ -2336,8 +2330,7 @@ Public Class ClassFCDATUM
         End If
         ' Minutes divided by 100 and seconds divided by 10000 give the packed D.MMSS layout
         ' that GMSDEG expects.
-        ANGGMS = (G + M / 100 + S / 10000) * SINAL
-        Return ANGGMS
+        Return (G + M / 100 + S / 10000) * SINAL
     End Function
 
     ''' <summary>
