@@ -234,7 +234,6 @@ Public Class ClassFCDATUM
         Dim LON As Double
         LON = LONGR
 
-        LIM1 = IMEC
         LIM1 = XMC
 
         ' XMC is given in positive degrees. "W" negates it so that it compares with a signed
