@@ -220,7 +220,7 @@ Public Class ClassFCDATUM
         Dim A_3 As Double
         Dim n As Double
         Dim H0 As Double
-        Dim jI As Double
+        Dim P As Double
         Dim UTME As Double
         Dim UTMN As Double
         Dim A_5 As Double
@@ -315,21 +315,21 @@ Public Class ClassFCDATUM
         H0 = 1.13952694919095E-16 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * (Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 3 / 6) * (1 - Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 2) * 0.999995 * 1.0E+12
 
         'Calculo das diferenças em segundos
-        jI = 0.0001 * ((LON - LIM1) * 3600) * Math.Sign(0.0001 * ((LON - LIM1) * 3600))
+        P = 0.0001 * ((LON - LIM1) * 3600) * Math.Sign(0.0001 * ((LON - LIM1) * 3600))
 
-        ' jI is |ΔLON| in units of 10000 arc-seconds: LON -44.5 against meridian -45 gives
-        ' 1800″, so jI = 0.18. Odd powers of jI go into easting and even powers into northing.
+        ' P is |ΔLON| in units of 10000 arc-seconds: LON -44.5 against meridian -45 gives
+        ' 1800″, so P = 0.18. Odd powers of P go into easting and even powers into northing.
         If LIM1 < LON Then
-            UTME = 400000.0 + (n * jI + H0 * jI ^ 3 + S4 * jI ^ 5)
+            UTME = 400000.0 + (n * P + H0 * P ^ 3 + S4 * P ^ 5)
         Else
-            UTME = 400000.0 - (n * jI + H0 * jI ^ 3 + S4 * jI ^ 5)
+            UTME = 400000.0 - (n * P + H0 * P ^ 3 + S4 * P ^ 5)
         End If
 
         ' Hemisphere follows the sign of LAT, and southern northings count down from 5000000.
         If LAT < 0 Then
-            UTMN = 5000000 - (HI + HFE * jI ^ 2 + H4 * jI ^ 4 + S2 * jI ^ 6)
+            UTMN = 5000000 - (HI + HFE * P ^ 2 + H4 * P ^ 4 + S2 * P ^ 6)
         Else
-            UTMN = HI + HFE * jI ^ 2 + H4 * jI ^ 4 + S2 * jI ^ 6
+            UTMN = HI + HFE * P ^ 2 + H4 * P ^ 4 + S2 * P ^ 6
         End If
 
         RTMN = UTMN
