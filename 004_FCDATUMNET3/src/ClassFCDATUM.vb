@@ -931,14 +931,14 @@ Public Class ClassFCDATUM
         ' comes back negative, and a positive XMC gives a negative longitude.
         LATGMSX = DEGGMS(LAT7 - T7P / 3600 + T8P / 3600 - T9P / 3600) * -1
         ' DEGGMS packs to D.MMSS and GMSDEG unpacks it, so LATGR ends up in decimal degrees.
-        LATGR = Val(GMSDEG(LATGMSX))
+        LATGR = GMSDEG(LATGMSX)
 
         If XUTME > 500000 Then
             LONGMSX = DEGGMS(XMC - DLON / 3600) * -1
         Else
             LONGMSX = DEGGMS(XMC + DLON / 3600) * -1
         End If
-        LONGR = Val(GMSDEG(LONGMSX))
+        LONGR = GMSDEG(LONGMSX)
 
         ' DEGGMS is applied to the magnitude and the sign is restored, so CM is packed D.MMSS:
         ' a convergence of -0.5° becomes -0.3000, that is -0°30'00".
