@@ -1433,35 +1433,35 @@ Public Class ClassFCDATUM
 
         ' Only indices 0 to 3 set A and RF. An index of 4 or 5 leaves RF at zero, so F = 1/0
         ' is infinite and the outputs are NaN.
-        If IDAT1 = 0 Then
+        If IDAT1 = SAD_69 Then
             A1 = ASAD_69
             RF1 = FSAD_69
         End If
-        If IDAT2 = 0 Then
+        If IDAT2 = SAD_69 Then
             A2 = ASAD_69
             RF2 = FSAD_69
         End If
-        If IDAT1 = 1 Then
+        If IDAT1 = COR_ALEG Then
             A1 = ACOR_ALEG
             RF1 = FCOR_ALEG
         End If
-        If IDAT2 = 1 Then
+        If IDAT2 = COR_ALEG Then
             A2 = ACOR_ALEG
             RF2 = FCOR_ALEG
         End If
-        If IDAT1 = 2 Then
+        If IDAT1 = WGS_84 Then
             A1 = AWGS_84
             RF1 = FWGS_84
         End If
-        If IDAT2 = 2 Then
+        If IDAT2 = WGS_84 Then
             A2 = AWGS_84
             RF2 = FWGS_84
         End If
-        If IDAT1 = 3 Then
+        If IDAT1 = SIRGAS2000 Then
             A1 = ASIRGAS2000
             RF1 = FSIRGAS2000
         End If
-        If IDAT2 = 3 Then
+        If IDAT2 = SIRGAS2000 Then
             A2 = ASIRGAS2000
             RF2 = FSIRGAS2000
         End If
@@ -2056,35 +2056,35 @@ Public Class ClassFCDATUM
         TZ = LSTZ(INDICE - 1) * SINAL
         ID2 = IDAT2 + 1
 
-        If IDAT1 = 0 Then
+        If IDAT1 = SAD_69 Then
             A1 = ASAD_69
             RF1 = FSAD_69
         End If
-        If IDAT2 = 0 Then
+        If IDAT2 = SAD_69 Then
             A2 = ASAD_69
             RF2 = FSAD_69
         End If
-        If IDAT1 = 1 Then
+        If IDAT1 = COR_ALEG Then
             A1 = ACOR_ALEG
             RF1 = FCOR_ALEG
         End If
-        If IDAT2 = 1 Then
+        If IDAT2 = COR_ALEG Then
             A2 = ACOR_ALEG
             RF2 = FCOR_ALEG
         End If
-        If IDAT1 = 2 Then
+        If IDAT1 = WGS_84 Then
             A1 = AWGS_84
             RF1 = FWGS_84
         End If
-        If IDAT2 = 2 Then
+        If IDAT2 = WGS_84 Then
             A2 = AWGS_84
             RF2 = FWGS_84
         End If
-        If IDAT1 = 3 Then
+        If IDAT1 = SIRGAS2000 Then
             A1 = ASIRGAS2000
             RF1 = FSIRGAS2000
         End If
-        If IDAT2 = 3 Then
+        If IDAT2 = SIRGAS2000 Then
             A2 = ASIRGAS2000
             RF2 = FSIRGAS2000
         End If
