@@ -220,7 +220,7 @@ Public Class ClassFCDATUM
         Dim A_3 As Double
         Dim n As Double
         Dim H0 As Double
-        Dim jI As Double
+        Dim P As Double
         Dim UTME As Double
         Dim UTMN As Double
         Dim A_5 As Double
@@ -234,7 +234,6 @@ Public Class ClassFCDATUM
         Dim LON As Double
         LON = LONGR
 
-        LIM1 = IMEC
         LIM1 = XMC
 
         ' XMC is given in positive degrees. "W" negates it so that it compares with a signed
@@ -316,21 +315,21 @@ Public Class ClassFCDATUM
         H0 = 1.13952694919095E-16 * (A_3 / Math.Sqrt(1 - (A_3 ^ 2 - A_5 ^ 2) / A_3 ^ 2 * Math.Sin(RADIANOS(LAT)) ^ 2)) * (Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 3 / 6) * (1 - Math.Tan(RADIANOS(LAT * Math.Sign(LAT))) ^ 2 + (Math.Sqrt(A_3 ^ 2 - A_5 ^ 2) / A_5) ^ 2 * Math.Cos(RADIANOS(LAT * Math.Sign(LAT))) ^ 2) * 0.999995 * 1.0E+12
 
         'Calculo das diferenças em segundos
-        jI = 0.0001 * ((LON - LIM1) * 3600) * Math.Sign(0.0001 * ((LON - LIM1) * 3600))
+        P = 0.0001 * ((LON - LIM1) * 3600) * Math.Sign(0.0001 * ((LON - LIM1) * 3600))
 
-        ' jI is |ΔLON| in units of 10000 arc-seconds: LON -44.5 against meridian -45 gives
-        ' 1800″, so jI = 0.18. Odd powers of jI go into easting and even powers into northing.
+        ' P is |ΔLON| in units of 10000 arc-seconds: LON -44.5 against meridian -45 gives
+        ' 1800″, so P = 0.18. Odd powers of P go into easting and even powers into northing.
         If LIM1 < LON Then
-            UTME = 400000.0 + (n * jI + H0 * jI ^ 3 + S4 * jI ^ 5)
+            UTME = 400000.0 + (n * P + H0 * P ^ 3 + S4 * P ^ 5)
         Else
-            UTME = 400000.0 - (n * jI + H0 * jI ^ 3 + S4 * jI ^ 5)
+            UTME = 400000.0 - (n * P + H0 * P ^ 3 + S4 * P ^ 5)
         End If
 
         ' Hemisphere follows the sign of LAT, and southern northings count down from 5000000.
         If LAT < 0 Then
-            UTMN = 5000000 - (HI + HFE * jI ^ 2 + H4 * jI ^ 4 + S2 * jI ^ 6)
+            UTMN = 5000000 - (HI + HFE * P ^ 2 + H4 * P ^ 4 + S2 * P ^ 6)
         Else
-            UTMN = HI + HFE * jI ^ 2 + H4 * jI ^ 4 + S2 * jI ^ 6
+            UTMN = HI + HFE * P ^ 2 + H4 * P ^ 4 + S2 * P ^ 6
         End If
 
         RTMN = UTMN
@@ -621,7 +620,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     Private Sub CONV_UTMGEO2(ByVal XIDATUM As Integer, ByVal XUTME As Double, ByVal XUTMN As Double, ByVal XMC As Integer, ByVal XNS As String, ByVal XEW As String)
-        Dim FE, A, DEC, BT1, BT2, BT3, BT4, BT5, BT6, BT7, PB, PA, E, N0, K, n, E2, CSI As Double
+        Dim FE, A, BT1, BT2, BT3, BT4, BT5, BT6, BT7, PB, PA, E, N0, K, n, E2, CSI As Double
         Dim DT0, TAU1, SIG1, FT1, DT1, TAU2, SIG2, FT2, DT2, TAU3, ETA, SIG3, FT3, DT3, TAU4, SIG4, FT4, DT4, TAU5, SIG5, FT5 As Double
         Dim CSI1, DT5, TAU6, SIG6, FT6, DT6, TAU7, ETA1, TAUL, LBD, TAU0, SIG0, FT0 As Double
         Dim LATGMSX, LONGMSX As String
@@ -796,10 +795,8 @@ Public Class ClassFCDATUM
         LONGMSX = LOND & "°" & LONM & "'" & LONS.ToString("F5") & """"
 
         ' Only the decimal values leave this routine, through VVLONDEC and VVLATDEC.
-        DEC = LONDEC
-        VVLONDEC = DEC
-        DEC = LATDEC
-        VVLATDEC = DEC
+        VVLONDEC = LONDEC
+        VVLATDEC = LATDEC
     End Sub
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -934,14 +931,14 @@ Public Class ClassFCDATUM
         ' comes back negative, and a positive XMC gives a negative longitude.
         LATGMSX = DEGGMS(LAT7 - T7P / 3600 + T8P / 3600 - T9P / 3600) * -1
         ' DEGGMS packs to D.MMSS and GMSDEG unpacks it, so LATGR ends up in decimal degrees.
-        LATGR = Val(GMSDEG(LATGMSX))
+        LATGR = GMSDEG(LATGMSX)
 
         If XUTME > 500000 Then
             LONGMSX = DEGGMS(XMC - DLON / 3600) * -1
         Else
             LONGMSX = DEGGMS(XMC + DLON / 3600) * -1
         End If
-        LONGR = Val(GMSDEG(LONGMSX))
+        LONGR = GMSDEG(LONGMSX)
 
         ' DEGGMS is applied to the magnitude and the sign is restored, so CM is packed D.MMSS:
         ' a convergence of -0.5° becomes -0.3000, that is -0°30'00".
@@ -1242,7 +1239,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     <LispFunction("FCDATUM")> _
-    Public Function FCADTUM(ByVal rbfArgs As ResultBuffer) As ResultBuffer
+    Public Function FCDATUM(ByVal rbfArgs As ResultBuffer) As ResultBuffer
         ' Arguments are source and target datum index, latitude and longitude in decimal
         ' degrees, and height. Returns the shifted latitude, longitude and height.
         Dim a As Array = rbfArgs.AsArray
@@ -1436,35 +1433,35 @@ Public Class ClassFCDATUM
 
         ' Only indices 0 to 3 set A and RF. An index of 4 or 5 leaves RF at zero, so F = 1/0
         ' is infinite and the outputs are NaN.
-        If IDAT1 = 0 Then
+        If IDAT1 = SAD_69 Then
             A1 = ASAD_69
             RF1 = FSAD_69
         End If
-        If IDAT2 = 0 Then
+        If IDAT2 = SAD_69 Then
             A2 = ASAD_69
             RF2 = FSAD_69
         End If
-        If IDAT1 = 1 Then
+        If IDAT1 = COR_ALEG Then
             A1 = ACOR_ALEG
             RF1 = FCOR_ALEG
         End If
-        If IDAT2 = 1 Then
+        If IDAT2 = COR_ALEG Then
             A2 = ACOR_ALEG
             RF2 = FCOR_ALEG
         End If
-        If IDAT1 = 2 Then
+        If IDAT1 = WGS_84 Then
             A1 = AWGS_84
             RF1 = FWGS_84
         End If
-        If IDAT2 = 2 Then
+        If IDAT2 = WGS_84 Then
             A2 = AWGS_84
             RF2 = FWGS_84
         End If
-        If IDAT1 = 3 Then
+        If IDAT1 = SIRGAS2000 Then
             A1 = ASIRGAS2000
             RF1 = FSIRGAS2000
         End If
-        If IDAT2 = 3 Then
+        If IDAT2 = SIRGAS2000 Then
             A2 = ASIRGAS2000
             RF2 = FSIRGAS2000
         End If
@@ -1505,7 +1502,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     <LispFunction("FCDATUM2X")> _
-    Public Function FCADTUM2(ByVal rbfArgs As ResultBuffer) As ResultBuffer
+    Public Function FCDATUM2X(ByVal rbfArgs As ResultBuffer) As ResultBuffer
         ' Same arguments and results as FCDATUM, but uses the explicit pair table in
         ' CONV_DATUM2X.
         Dim a As Array = rbfArgs.AsArray
@@ -1727,7 +1724,7 @@ Public Class ClassFCDATUM
 
     '-------------------------------------------------------------------------------------------------------------------------------------------------------------
     <LispFunction("FCDATUM2")> _
-    Public Function FCADTUM3(ByVal rbfArgs As ResultBuffer) As ResultBuffer
+    Public Function FCDATUM2(ByVal rbfArgs As ResultBuffer) As ResultBuffer
         ' Same arguments and results as FCDATUM, converted through Earth-centred coordinates
         ' in CONV_DATUM2. Accepts indices 0 to 5.
         Dim a As Array = rbfArgs.AsArray
@@ -2059,35 +2056,35 @@ Public Class ClassFCDATUM
         TZ = LSTZ(INDICE - 1) * SINAL
         ID2 = IDAT2 + 1
 
-        If IDAT1 = 0 Then
+        If IDAT1 = SAD_69 Then
             A1 = ASAD_69
             RF1 = FSAD_69
         End If
-        If IDAT2 = 0 Then
+        If IDAT2 = SAD_69 Then
             A2 = ASAD_69
             RF2 = FSAD_69
         End If
-        If IDAT1 = 1 Then
+        If IDAT1 = COR_ALEG Then
             A1 = ACOR_ALEG
             RF1 = FCOR_ALEG
         End If
-        If IDAT2 = 1 Then
+        If IDAT2 = COR_ALEG Then
             A2 = ACOR_ALEG
             RF2 = FCOR_ALEG
         End If
-        If IDAT1 = 2 Then
+        If IDAT1 = WGS_84 Then
             A1 = AWGS_84
             RF1 = FWGS_84
         End If
-        If IDAT2 = 2 Then
+        If IDAT2 = WGS_84 Then
             A2 = AWGS_84
             RF2 = FWGS_84
         End If
-        If IDAT1 = 3 Then
+        If IDAT1 = SIRGAS2000 Then
             A1 = ASIRGAS2000
             RF1 = FSIRGAS2000
         End If
-        If IDAT2 = 3 Then
+        If IDAT2 = SIRGAS2000 Then
             A2 = ASIRGAS2000
             RF2 = FSIRGAS2000
         End If
@@ -2233,19 +2230,17 @@ Public Class ClassFCDATUM
         ' Arguments are an angle in decimal degrees and a type: "LAT", "LON", or anything else
         ' for a signed plain angle. Returns text with seconds to three decimals in the current
         ' culture's format. Minutes are not zero-padded.
-        Dim ANG As Double
         Dim a As Array = rbfArgs.AsArray
         Dim argVaR As TypedValue = a.GetValue(0)
         Dim GR, MN, SG As Double
-        Dim HEMI, RET As String
+        Dim HEMI As String
         Dim ANGD As Double
         Dim TIPO, GMS, GRS, MINS, SEGS As String
 
-        ANG = argVaR.Value
+        ANGD = argVaR.Value
         Dim argVaR1 As TypedValue = a.GetValue(1)
         TIPO = argVaR1.Value
 
-        ANGD = ANG
         ' Fix truncates toward zero, so GR, MN and SG share the sign of the angle. Their
         ' magnitudes are printed and the sign goes into HEMI, so -23.5 as "LAT" prints as
         ' 23°30'00.000"S.
@@ -2278,15 +2273,14 @@ Public Class ClassFCDATUM
                 GMS = HEMI & GRS & "°" & MINS & "'" & SEGS & """"
         End Select
 
-        RET = GMS
-        Return RET
+        Return GMS
     End Function
 
     ''' <summary>
     ''' Unpacks D.MMSS into decimal degrees: 10.3030 becomes 10 + 30/60 + 30/3600 = 10.508333.
     ''' </summary>
     Public Function GMSDEG(ByVal AngGMS As Double) As Double
-        Dim W, G, ANGDEC, M As Double
+        Dim W, G, M As Double
         Dim PI As Double = 4 * Math.Atan(1)
         Dim S As Double
         ' The sign is taken off first so that Fix and the digit split work on the magnitude.
@@ -2300,8 +2294,7 @@ Public Class ClassFCDATUM
         W = Math.Round((W - G) * 100, 10)
         M = Fix(W)
         S = (W - M) * 100
-        ANGDEC = (G + M / 60 + S / 3600) * SINAL
-        Return ANGDEC
+        Return (G + M / 60 + S / 3600) * SINAL
     End Function
 
     ''' <summary>
@@ -2309,7 +2302,7 @@ Public Class ClassFCDATUM
     ''' input is rounded to 9 places and the minutes to 7.
     ''' </summary>
     Public Function DEGGMS(ByVal AngDeg As Double) As Double
-        Dim W, ANGGMS, G, M, PI, S As Double
+        Dim W, G, M, PI, S As Double
         Dim SINAL As Integer = Math.Sign(AngDeg)
         AngDeg *= SINAL
         PI = 4 * Math.Atan(1)
@@ -2336,8 +2329,7 @@ Public Class ClassFCDATUM
         End If
         ' Minutes divided by 100 and seconds divided by 10000 give the packed D.MMSS layout
         ' that GMSDEG expects.
-        ANGGMS = (G + M / 100 + S / 10000) * SINAL
-        Return ANGGMS
+        Return (G + M / 100 + S / 10000) * SINAL
     End Function
 
     ''' <summary>
