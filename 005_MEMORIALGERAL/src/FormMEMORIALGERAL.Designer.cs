@@ -61,10 +61,7 @@ namespace MEMORIALGERAL
 			XLDATUM[3] = "SIRGAS2000";
 			IDATUM = 3;
 			ComboBox7.Items.AddRange(XLDATUM);
-			{
-				var withBlock = ComboBox7;
-				withBlock.Text = XLDATUM[IDATUM];
-			}
+			ComboBox7.Text = XLDATUM[IDATUM];
 			XDATUM = XLDATUM[IDATUM];
 			XLMC[0] = "33";
 			XLMC[1] = "39";
@@ -75,14 +72,8 @@ namespace MEMORIALGERAL
 			XLMC[6] = "69";
 			XLMC[7] = "75";
 			ComboBox4.Items.AddRange(XLMC);
-			{
-				var withBlock = ComboBox4;
-				withBlock.Text = "51";
-			}
-			{
-				var withBlock = ComboBox3;
-				withBlock.Text = "S";
-			}
+			ComboBox4.Text = "51";
+			ComboBox3.Text = "S";
 			XLESC[0] = "100";
 			XLESC[1] = "125";
 			XLESC[2] = "200";
@@ -104,10 +95,7 @@ namespace MEMORIALGERAL
 			XLESC[18] = "75000";
 			XLESC[19] = "100000";
 			ComboBox5.Items.AddRange(XLESC);
-			{
-				var withBlock = ComboBox5;
-				withBlock.Text = "2000";
-			}
+			ComboBox5.Text = "2000";
 			XLFOR[0] = "A0";
 			XLFOR[1] = "A1";
 			XLFOR[2] = "A1-SC";
@@ -115,10 +103,7 @@ namespace MEMORIALGERAL
 			XLFOR[4] = "A3";
 			XLFOR[5] = "A4";
 			ComboBox6.Items.AddRange(XLFOR);
-			{
-				var withBlock = ComboBox6;
-				withBlock.Text = "A0";
-			}
+			ComboBox6.Text = "A0";
 			XLNCDA[0] = "-1";
 			XLNCDA[1] = "0";
 			XLNCDA[2] = "1";
@@ -126,20 +111,14 @@ namespace MEMORIALGERAL
 			XLNCDA[4] = "3";
 			XLNCDA[5] = "4";
 			ComboBox11.Items.AddRange(XLNCDA);
-			{
-				var withBlock = ComboBox11;
-				withBlock.Text = "0";
-			}
+			ComboBox11.Text = "0";
 			XLNCDD[0] = "0";
 			XLNCDD[1] = "1";
 			XLNCDD[2] = "2";
 			XLNCDD[3] = "3";
 			XLNCDD[4] = "4";
 			ComboBox8.Items.AddRange(XLNCDD);
-			{
-				var withBlock = ComboBox8;
-				withBlock.Text = "3";
-			}
+			ComboBox8.Text = "3";
 			XLNCDC[0] = "0";
 			XLNCDC[1] = "1";
 			XLNCDC[2] = "2";
@@ -148,10 +127,7 @@ namespace MEMORIALGERAL
 			XLNCDC[5] = "5";
 			XLNCDC[6] = "6";
 			ComboBox9.Items.AddRange(XLNCDC);
-			{
-				var withBlock = ComboBox9;
-				withBlock.Text = "3";
-			}
+			ComboBox9.Text = "3";
 			XLMODMEM[0] = "GERAL-1     -Confrontante/Azimute/Distancia/Ponto/UTM N,E";
 			XLMODMEM[1] = "GERAL-2     -Confrontante/Azimute/Distancia/Marco";
 			XLMODMEM[2] = "GERAL-3     -Confrontante/Azimute/Distancia/Ponto/UTM N,E";
@@ -199,10 +175,7 @@ namespace MEMORIALGERAL
 			XLMODMEM[44] = "TABULAR-AM  -Vertices/Distancia/Azimute/MC/UTM:E,N/Confrontante";
 			XLMODMEM[45] = "*OUTROS*";
 			ComboBox10.Items.AddRange(XLMODMEM);
-			{
-				var withBlock = ComboBox10;
-				withBlock.Text = "GERAL";
-			}
+			ComboBox10.Text = "GERAL";
 			if (Operators.CompareString(ComboBox5.Text, "", false) == 0)
 				ComboBox5.Text = "2000";
 			if (Operators.CompareString(ComboBox6.Text, "", false) == 0)
