@@ -1,5 +1,4 @@
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace MEMORIALGERAL
 {
@@ -176,11 +175,11 @@ namespace MEMORIALGERAL
 			XLMODMEM[45] = "*OUTROS*";
 			ComboBox10.Items.AddRange(XLMODMEM);
 			ComboBox10.Text = "GERAL";
-			if (Operators.CompareString(ComboBox5.Text, "", false) == 0)
+			if (ComboBox5.Text == "")
 				ComboBox5.Text = "2000";
-			if (Operators.CompareString(ComboBox6.Text, "", false) == 0)
+			if (ComboBox6.Text == "")
 				ComboBox6.Text = "A0";
-			if (Operators.CompareString(ComboBox10.Text, "", false) == 0)
+			if (ComboBox10.Text == "")
 				ComboBox10.Text = "GERAL";
 			ComboBox12.Items.Clear();
 			ComboBox12.Items.Add("Arial");
