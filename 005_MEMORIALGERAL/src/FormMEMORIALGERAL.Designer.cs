@@ -204,8 +204,7 @@ namespace MEMORIALGERAL
 			int i = ComboBox1.SelectedIndex;
 			if (i < 0)
 				return;
-			string n = Strings.Mid(XLPONTO[i], 1, 1);
-			TXTPONTO.Text = n + Strings.Mid(TXTPONTO.Text, 2);
+			TXTPONTO.Text = Strings.Mid(XLPONTO[i], 1, 1) + Strings.Mid(TXTPONTO.Text, 2);
 			XPONTO[ILBP] = TXTPONTO.Text;
 			if (ILBP == 0)
 				XPONTO[XNPT - 1] = XPONTO[ILBP];
@@ -224,7 +223,6 @@ namespace MEMORIALGERAL
 
 		private void ComboBox3_SelectedIndexChanged(object sender, System.EventArgs e)
 		{
-			int i = ComboBox3.SelectedIndex;
 		}
 
 		private void ComboBox7_SelectedIndexChanged(object sender, System.EventArgs e)
