@@ -24,7 +24,7 @@ namespace MEMORIALGERAL
 			CtrlPos[CtrlPos.GetUpperBound(0)].Height = Height;
 		}
 
-		private void FormMEMORIAL_Load(object sender, System.EventArgs e)
+		private void FormMEMORIALGERAL_Load(object sender, System.EventArgs e)
 		{
 			XFLAGVERIFICA = true;
 			XLPONTO[0] = "M-Marco";

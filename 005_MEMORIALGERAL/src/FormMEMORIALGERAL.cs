@@ -117,7 +117,7 @@ namespace MEMORIALGERAL
 			Text = "MEMORIAL GERAL";
 			ResumeLayout(false);
 
-			Load += FormMEMORIAL_Load;
+			Load += FormMEMORIALGERAL_Load;
 			ComboBox1.TextChanged += ComboBox1_TextChanged;
 			ComboBox2.TextChanged += ComboBox2_TextChanged;
 			ComboBox3.SelectedIndexChanged += ComboBox3_SelectedIndexChanged;
