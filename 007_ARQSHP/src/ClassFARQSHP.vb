@@ -52,7 +52,6 @@ Public Class ClassFARQSHP
         ' Drops the last four characters and adds ".TXT", so "C:\map\roads.shp" gives
         ' "C:\map\roads.TXT"; a path under four characters raises an error here.
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".TXT"
-        Dim x As Integer
         FileOpen(1, OutPut, OpenMode.Output)
         Dim Result As String
         Result = "OK"
@@ -161,8 +160,6 @@ Public Class ClassFARQSHP
         ' Nome de Arquivo de Entrada
         Dim iArq As String = rbfTPArq.Value
         Dim NewFLD As ShapeField
-        ' CRIA OBJETO SHAPE 
-        Dim ObjShp As New ArcShapeFileDLL.ShapeFiles
         ' Abertura do Arquivo em Disco.
         Dim OutPut As String
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".SHP"
@@ -248,7 +245,6 @@ Public Class ClassFARQSHP
         Dim OutPut As String
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".SHP"
 
-        Dim ObjShp As New ArcShapeFileDLL.ShapeFiles
         Dim NewFLD As ShapeField
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
