@@ -167,7 +167,7 @@ Public Class ClassFARQSHP
         Dim VLN As String
         Dim vTTT As String
         Dim xxx As Double, yyy As Double
-        Dim ObjShpIMP As ArcShapeFileDLL.ShapeFiles
+        Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
 
         FileOpen(3, iArq, OpenMode.Input)
@@ -176,9 +176,9 @@ Public Class ClassFARQSHP
             ' The first line names the shape type after one leading character, so "*shpPolygon" gives
             ' "shpPolygon"; Option Compare Text makes the match case-insensitive.
             iTPFShape = Mid(VLN, 2)
-            ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
+            ObjShp = New ArcShapeFileDLL.ShapeFiles
 
-            With ObjShpIMP
+            With ObjShp
                 Select Case iTPFShape
                     Case "shpPolygon"
                         .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolygon)
@@ -222,7 +222,7 @@ Public Class ClassFARQSHP
             ' ENDOF LOOP DE LEITURA
         Finally
             FileClose(3)
-            If ObjShpIMP IsNot Nothing Then ObjShpIMP.Dispose()
+            If ObjShp IsNot Nothing Then ObjShp.Dispose()
         End Try
 
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
@@ -250,11 +250,11 @@ Public Class ClassFARQSHP
         Dim VLN As String
         Dim vTTT As String
         Dim xxx As Double, yyy As Double, zzz As Double
-        Dim ObjShpIMP As ArcShapeFileDLL.ShapeFiles
+        Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
 
-        ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
-        With ObjShpIMP
+        ObjShp = New ArcShapeFileDLL.ShapeFiles
+        With ObjShp
             FileOpen(3, iArq, OpenMode.Input)
             Try
                 VLN = LineInput(3)
