@@ -166,7 +166,7 @@ Public Class ClassFARQSHP
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
         Dim vTTT As String
-        Dim xxx As Double, yyy As Double
+        Dim pX As Double, pY As Double
         Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
 
@@ -210,9 +210,9 @@ Public Class ClassFARQSHP
                 While Not EOF(3)
                     vTTT = Mid(VLN, 1, 10)
                     ' A blank or non-numeric column raises an error when converted to Double.
-                    xxx = Mid(VLN, 11, 20)
-                    yyy = Mid(VLN, 31, 20)
-                    VPt = .Vertices.AddVertice(xxx, yyy)
+                    pX = Mid(VLN, 11, 20)
+                    pY = Mid(VLN, 31, 20)
+                    VPt = .Vertices.AddVertice(pX, pY)
                     VLN = LineInput(3)
                 End While
 
@@ -249,7 +249,7 @@ Public Class ClassFARQSHP
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
         Dim vTTT As String
-        Dim xxx As Double, yyy As Double, zzz As Double
+        Dim pX As Double, pY As Double, pZ As Double
         Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
 
@@ -292,13 +292,13 @@ Public Class ClassFARQSHP
                     ' the end of the file.
                     While VLN <> "**"
                         vTTT = Mid(VLN, 1, 10)
-                        xxx = Mid(VLN, 11, 20)
-                        yyy = Mid(VLN, 31, 20)
+                        pX = Mid(VLN, 11, 20)
+                        pY = Mid(VLN, 31, 20)
                         If iTPFShape = "shpPointZ" Then
-                            zzz = Mid(VLN, 51, 20)
-                            VPt = .Vertices.AddVertice(xxx, yyy, zzz)
+                            pZ = Mid(VLN, 51, 20)
+                            VPt = .Vertices.AddVertice(pX, pY, pZ)
                         Else
-                            VPt = .Vertices.AddVertice(xxx, yyy)
+                            VPt = .Vertices.AddVertice(pX, pY)
                         End If
 
                         VLN = LineInput(3)
