@@ -226,9 +226,7 @@ Public Class ClassFARQSHP
         End Try
 
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
-        Dim Result As String
-        Result = "OK"
-        Return Result
+        Return "OK"
     End Function
     ''' <summary>
     ''' Builds one record per block of vertex lines; each block ends with a "**" line.
@@ -313,9 +311,7 @@ Public Class ClassFARQSHP
         ' ENDOF LOOP DE LEITURA
 
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
-        Dim Result As String
-        Result = "OK"
-        Return Result
+        Return "OK"
     End Function
 
 End Class
