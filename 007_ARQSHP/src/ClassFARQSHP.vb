@@ -165,7 +165,7 @@ Public Class ClassFARQSHP
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".SHP"
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
-        Dim vTTT As String
+        Dim vRotulo As String
         Dim pX As Double, pY As Double
         Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
@@ -208,7 +208,7 @@ Public Class ClassFARQSHP
                 ' line is read, so that line is never added; the file needs a closing line after the
                 ' last vertex.
                 While Not EOF(3)
-                    vTTT = Mid(VLN, 1, 10)
+                    vRotulo = Mid(VLN, 1, 10)
                     ' A blank or non-numeric column raises an error when converted to Double.
                     pX = Mid(VLN, 11, 20)
                     pY = Mid(VLN, 31, 20)
@@ -246,7 +246,7 @@ Public Class ClassFARQSHP
         Dim NewFLD As ShapeField
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
-        Dim vTTT As String
+        Dim vRotulo As String
         Dim pX As Double, pY As Double, pZ As Double
         Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
@@ -289,7 +289,7 @@ Public Class ClassFARQSHP
                     ' This loop does not check EOF, so a block with no closing "**" raises an error at
                     ' the end of the file.
                     While VLN <> "**"
-                        vTTT = Mid(VLN, 1, 10)
+                        vRotulo = Mid(VLN, 1, 10)
                         pX = Mid(VLN, 11, 20)
                         pY = Mid(VLN, 31, 20)
                         If iTPFShape = "shpPointZ" Then
