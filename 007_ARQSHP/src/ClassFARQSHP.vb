@@ -52,7 +52,6 @@ Public Class ClassFARQSHP
         ' Drops the last four characters and adds ".TXT", so "C:\map\roads.shp" gives
         ' "C:\map\roads.TXT"; a path under four characters raises an error here.
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".TXT"
-        Dim x As Integer
         FileOpen(1, OutPut, OpenMode.Output)
         Dim Result As String
         Result = "OK"
@@ -161,16 +160,14 @@ Public Class ClassFARQSHP
         ' Nome de Arquivo de Entrada
         Dim iArq As String = rbfTPArq.Value
         Dim NewFLD As ShapeField
-        ' CRIA OBJETO SHAPE 
-        Dim ObjShp As New ArcShapeFileDLL.ShapeFiles
         ' Abertura do Arquivo em Disco.
         Dim OutPut As String
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".SHP"
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
-        Dim vTTT As String
-        Dim xxx As Double, yyy As Double
-        Dim ObjShpIMP As ArcShapeFileDLL.ShapeFiles
+        Dim vRotulo As String
+        Dim pX As Double, pY As Double
+        Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
 
         FileOpen(3, iArq, OpenMode.Input)
@@ -179,9 +176,9 @@ Public Class ClassFARQSHP
             ' The first line names the shape type after one leading character, so "*shpPolygon" gives
             ' "shpPolygon"; Option Compare Text makes the match case-insensitive.
             iTPFShape = Mid(VLN, 2)
-            ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
+            ObjShp = New ArcShapeFileDLL.ShapeFiles
 
-            With ObjShpIMP
+            With ObjShp
                 Select Case iTPFShape
                     Case "shpPolygon"
                         .OpenShape(OutPut, ArcShapeFileDLL.ShapeFiles.eNew.shpAddNew, ArcShapeFileDLL.ShapeFiles.eShapeType.shpPolygon)
@@ -211,11 +208,11 @@ Public Class ClassFARQSHP
                 ' line is read, so that line is never added; the file needs a closing line after the
                 ' last vertex.
                 While Not EOF(3)
-                    vTTT = Mid(VLN, 1, 10)
+                    vRotulo = Mid(VLN, 1, 10)
                     ' A blank or non-numeric column raises an error when converted to Double.
-                    xxx = Mid(VLN, 11, 20)
-                    yyy = Mid(VLN, 31, 20)
-                    VPt = .Vertices.AddVertice(xxx, yyy)
+                    pX = Mid(VLN, 11, 20)
+                    pY = Mid(VLN, 31, 20)
+                    VPt = .Vertices.AddVertice(pX, pY)
                     VLN = LineInput(3)
                 End While
 
@@ -225,13 +222,11 @@ Public Class ClassFARQSHP
             ' ENDOF LOOP DE LEITURA
         Finally
             FileClose(3)
-            If ObjShpIMP IsNot Nothing Then ObjShpIMP.Dispose()
+            If ObjShp IsNot Nothing Then ObjShp.Dispose()
         End Try
 
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
-        Dim Result As String
-        Result = "OK"
-        Return Result
+        Return "OK"
     End Function
     ''' <summary>
     ''' Builds one record per block of vertex lines; each block ends with a "**" line.
@@ -248,17 +243,16 @@ Public Class ClassFARQSHP
         Dim OutPut As String
         OutPut = Mid(iArq, 1, Len(iArq) - 4) + ".SHP"
 
-        Dim ObjShp As New ArcShapeFileDLL.ShapeFiles
         Dim NewFLD As ShapeField
         Dim VPt As ArcShapeFileDLL.Vertice
         Dim VLN As String
-        Dim vTTT As String
-        Dim xxx As Double, yyy As Double, zzz As Double
-        Dim ObjShpIMP As ArcShapeFileDLL.ShapeFiles
+        Dim vRotulo As String
+        Dim pX As Double, pY As Double, pZ As Double
+        Dim ObjShp As ArcShapeFileDLL.ShapeFiles
         Dim iTPFShape As String
 
-        ObjShpIMP = New ArcShapeFileDLL.ShapeFiles
-        With ObjShpIMP
+        ObjShp = New ArcShapeFileDLL.ShapeFiles
+        With ObjShp
             FileOpen(3, iArq, OpenMode.Input)
             Try
                 VLN = LineInput(3)
@@ -295,14 +289,14 @@ Public Class ClassFARQSHP
                     ' This loop does not check EOF, so a block with no closing "**" raises an error at
                     ' the end of the file.
                     While VLN <> "**"
-                        vTTT = Mid(VLN, 1, 10)
-                        xxx = Mid(VLN, 11, 20)
-                        yyy = Mid(VLN, 31, 20)
+                        vRotulo = Mid(VLN, 1, 10)
+                        pX = Mid(VLN, 11, 20)
+                        pY = Mid(VLN, 31, 20)
                         If iTPFShape = "shpPointZ" Then
-                            zzz = Mid(VLN, 51, 20)
-                            VPt = .Vertices.AddVertice(xxx, yyy, zzz)
+                            pZ = Mid(VLN, 51, 20)
+                            VPt = .Vertices.AddVertice(pX, pY, pZ)
                         Else
-                            VPt = .Vertices.AddVertice(xxx, yyy)
+                            VPt = .Vertices.AddVertice(pX, pY)
                         End If
 
                         VLN = LineInput(3)
@@ -317,9 +311,7 @@ Public Class ClassFARQSHP
         ' ENDOF LOOP DE LEITURA
 
         MsgBox(OutPut + vbCrLf + vbCrLf + "CRIADO COM SUCESSO!")
-        Dim Result As String
-        Result = "OK"
-        Return Result
+        Return "OK"
     End Function
 
 End Class
