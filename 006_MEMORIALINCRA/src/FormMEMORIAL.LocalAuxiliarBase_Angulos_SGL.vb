@@ -2,27 +2,23 @@ Partial Public Class FormMEMORIAL
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Converts one UTM grid point to latitude (PCL8), longitude (PCN8) and grid convergence
-    ''' (PA_AN8), all in decimal degrees. XA and XE enter only as Math.Sqrt(XA^2 - XE^2)/XA and
-    ''' XE^2, so they act as the semi-major and semi-minor axes. PCA10 and PCD10 are the point's
+    ''' Converts one UTM grid point to latitude (LATBASE), longitude (LONBASE) and grid convergence
+    ''' (CONVERGENCIA), all in decimal degrees. XA and XE enter only as Math.Sqrt(XA^2 - XE^2)/XA and
+    ''' XE^2, so they act as the semi-major and semi-minor axes. EBASE and NBASE are the point's
     ''' easting and northing.
     ''' </summary>
-    Private Sub CALCULA_LOCAL_AUXILIAR_BASE(ByVal PCA2 As String, ByVal PCA5 As Double, ByVal PCD5 As Double, ByVal PCD6 As Integer, ByVal PCA7 As String, ByVal PCA10 As Double, ByVal PCD10 As Double, ByVal PCE16 As Double, ByRef PCL8 As Double, ByRef PCN8 As Double, ByRef PA_AN8 As Double)
+    Private Sub CALCULA_LOCAL_AUXILIAR_BASE(ByVal NOMEDATUM As String, ByVal SEMIEIXOA As Double, ByVal SEMIEIXOB As Double, ByVal MERIDIANO As Integer, ByVal NOMEBASE As String, ByVal EBASE As Double, ByVal NBASE As Double, ByVal ALTBASE As Double, ByRef LATBASE As Double, ByRef LONBASE As Double, ByRef CONVERGENCIA As Double)
         'SUBROTINA DE CÁLCULO AUXILIAR BASE
-        Dim XHUSO As String
-        Dim XCMERID As String
         Dim XA As Double
         Dim XE As Double
         Dim XHEM As Integer
         Dim XFE As Double
         Dim XFN As Double
-        XHUSO = PCA2
-        XA = PCA5
-        XE = PCD5
-        XHEM = PCD6
-        XCMERID = PCA7
-        XFE = PCA10
-        XFN = PCD10
+        XA = SEMIEIXOA
+        XE = SEMIEIXOB
+        XHEM = MERIDIANO
+        XFE = EBASE
+        XFN = NBASE
         PI = 3.14159265358979
         Dim D_AE1, D_AN1, D_AF1, D_AO1, D_AP1, D_AQ1, DPHI2 As Double, DLAMR2 As Double, D_AL1, D_AM1, D_X2, D_Y2, D_P2, D_DEN2, D_LON2, D_AZ1 As Double
         Dim D_AH1, D_AI1, D_AJ1, D_AK1 As Double
@@ -72,7 +68,7 @@ Partial Public Class FormMEMORIAL
         ' Takes latitude in seconds minus the easting corrections, then converts back to degrees.
         ' For example, DPHI2 = 23 with corrections totalling 30" gives about 22.99167.
         DFIZ = (DPHI2 * 3600 - D_AH1 * (DLAMZ ^ 2) + D_AI1 * (DLAMZ ^ 4) - D_AL1 * (DLAMZ ^ 6)) / 3600
-        PCL8 = DFIZ
+        LATBASE = DFIZ
         '*** Cálculo do termo C
         D_AJ1 = 1 / Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (120 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 5) * Math.Sin(RADIANOS(0.000277777777777777))) * (5 + 28 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2) + 24 * (Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 4) + 6 * (((XA ^ 2 - XE ^ 2) / (XE ^ 2))) * (Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2) + 8 * (((XA ^ 2 - XE ^ 2) / (XE ^ 2))) * (Math.Sin(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2)) * 1.002002402241793 * 1.0E+30
         D_AK1 = 1 / Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) * Math.Sin(RADIANOS(0.000277777777777777))) * 1.0004001600640255 * 1.0E+6
@@ -81,13 +77,13 @@ Partial Public Class FormMEMORIAL
         D_AL1 = 1 / Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2)) / (6 * ((XA / Math.Sqrt(1 - (((XA ^ 2 - XE ^ 2) / XA ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2)))) ^ 3) * Math.Sin(RADIANOS(0.000277777777777777))) * (1 + 2 * ((Math.Tan(RADIANOS(DPHI2) * Math.Sign(DPHI2))) ^ 2) + (((XA ^ 2 - XE ^ 2) / (XE ^ 2))) * (Math.Cos(RADIANOS(DPHI2) * Math.Sign(DPHI2)) ^ 2)) * 1.001200960640384 * 1.0E+18 'Termo D
         DLAMR2 = (D_AK1 * DLAMZ - D_AL1 * DLAMZ ^ 3 + D_AJ1 * DLAMZ ^ 5) / 3600
         ' East of 500000 the offset is subtracted from |XHEM|, and west of it the offset is added.
-        ' PCN8 is therefore a positive west longitude, not a signed one.
+        ' LONBASE is therefore a positive west longitude, not a signed one.
         If (XFE > 500000) Then
             D_LON2 = (XHEM * Math.Sign(XHEM)) - DLAMR2
         Else
             D_LON2 = (XHEM * Math.Sign(XHEM)) + DLAMR2
         End If
-        PCN8 = D_LON2
+        LONBASE = D_LON2
         '*** Cálculo do azimute de Gauss 
         D_AE1 = Math.Tan(RADIANOS(DPHI2)) / (15 * ((XA / Math.Sqrt(1 - ((Math.Sqrt(XA ^ 2 - XE ^ 2) / XA) ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2))) ^ 5) * 4.84813681107636E-06) * (2 + 5 * Math.Tan(RADIANOS(DPHI2)) ^ 2 + 3 * (Math.Tan(RADIANOS(DPHI2))) ^ 4) * 1.002002402241793 * 1.0E+30
         D_AL1 = Math.Tan(RADIANOS(DPHI2)) / ((XA / Math.Sqrt(1 - ((Math.Sqrt(XA ^ 2 - XE ^ 2) / XA) ^ 2) * (Math.Sin(RADIANOS(DPHI2)) ^ 2))) * 4.84813681107636E-06) * 1.0004001600640255 * 1.0E+6
@@ -97,7 +93,7 @@ Partial Public Class FormMEMORIAL
         D_P2 = Math.Cos(RADIANOS(DFIZ))
         D_DEN2 = D_X2 / (Math.Sqrt(D_Y2 - (D_P2 * Math.Sin(RADIANOS(D_LON2 - (XHEM * Math.Sign(XHEM))))) ^ 2))
         D_X2 = XA * Math.Sqrt(1 - ((XA ^ 2 - XE ^ 2) / XA ^ 2)) / (1 - ((XA ^ 2 - XE ^ 2) / XA ^ 2) * Math.Sin(RADIANOS(DFIZ)) ^ 2)
-        D_Y2 = D_X2 / (D_X2 + PCE16) * D_DEN2
+        D_Y2 = D_X2 / (D_X2 + ALTBASE) * D_DEN2
         ' The 4.84813681107636E-06 divisor is one second of arc in radians, so the series yields
         ' seconds before the /3600. Convergence is negated east of the central meridian.
         If XFE > 500000 Then
@@ -105,7 +101,7 @@ Partial Public Class FormMEMORIAL
         Else
             D_AZ1 = (D_AL1 * DLAMZ - D_AM1 * DLAMZ ^ 3 + D_AE1 * DLAMZ ^ 5) / 3600
         End If
-        PA_AN8 = D_AZ1
+        CONVERGENCIA = D_AZ1
     End Sub
     ''' <summary>
     ''' Uses 4 * Math.Atan(1) for pi, so it does not depend on the PI field being set.

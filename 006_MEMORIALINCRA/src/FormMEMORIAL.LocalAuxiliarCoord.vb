@@ -3,21 +3,18 @@ Partial Public Class FormMEMORIAL
 
     ''' <summary>
     ''' Inverse UTM for a southern-hemisphere grid point, then the combined scale factor for the
-    ''' line from it to the point at PCL8/PCN8. B and C are the ellipsoid axes, F and G the easting
-    ''' and northing, D the central meridian in degrees, and PCE16 the elevation in B's units.
+    ''' line from it to the point at LATBASE/LONBASE. B and C are the ellipsoid axes, F and G the
+    ''' easting and northing, D the central meridian in degrees, and ALTBASE the elevation in B's units.
     ''' </summary>
-    Private Sub CALCULA_LOCAL_AUXILIAR_COORD(ByVal PCA2 As String, ByVal PCA5 As Double, ByVal PCD5 As Double, ByVal PCD6 As Integer, ByVal PCA7 As String, ByVal PCA10 As Double, ByVal PCD10 As Double, ByVal PCE16 As Double, ByVal PCL8 As Double, ByVal PCN8 As Double, ByVal PCG4 As String, ByVal PCH4 As Double, ByVal PCI4 As Double, ByRef PA_AM9 As Double)
+    Private Sub CALCULA_LOCAL_AUXILIAR_COORD(ByVal NOMEDATUM As String, ByVal SEMIEIXOA As Double, ByVal SEMIEIXOB As Double, ByVal MERIDIANO As Integer, ByVal NOMEBASE As String, ByVal EBASE As Double, ByVal NBASE As Double, ByVal ALTBASE As Double, ByVal LATBASE As Double, ByVal LONBASE As Double, ByVal NOMEPONTO As String, ByVal EPONTO As Double, ByVal NPONTO As Double, ByRef FATOR As Double)
 
-        Dim A, E As String
         Dim B, C, F, G As Double
         Dim D As Integer
-        A = PCA2
-        B = PCA5
-        C = PCD5
-        D = PCD6
-        E = PCG4
-        F = PCH4
-        G = PCI4
+        B = SEMIEIXOA
+        C = SEMIEIXOB
+        D = MERIDIANO
+        F = EPONTO
+        G = NPONTO
 
         Dim N, DN, M, DM, FE, FN, DFE, BM, p1, p2, p3, p4 As Double
         Dim LP, rBA As Double
@@ -160,13 +157,13 @@ Partial Public Class FormMEMORIAL
 
         V1 = 0.9996
         V2 = 1
-        ' Mean latitude of this point and PCL8.
-        B16 = (FN + PCL8) / 2
+        ' Mean latitude of this point and LATBASE.
+        B16 = (FN + LATBASE) / 2
 
         X16 = Math.Cos(RADIANOS(B16))
         ' Mean longitude minus the central meridian gives Δλ; its sign does not matter because it
         ' is squared.
-        B16 = (DFE + PCN8) / 2 - D * Math.Sign(D)
+        B16 = (DFE + LONBASE) / 2 - D * Math.Sign(D)
         ' Point scale factor. On the central meridian Δλ = 0, giving exactly 0.9996.
         N16 = V1 / (Math.Sqrt(V2 - ((X16 * Math.Sin(RADIANOS(B16))) ^ 2)))
         V1 = B * Math.Sqrt(1 - (((B ^ 2) - (C ^ 2)) / (B ^ 2)))
@@ -174,11 +171,11 @@ Partial Public Class FormMEMORIAL
 
         X16 = ((B ^ 2) - (C ^ 2)) / (B ^ 2)
 
-        B16 = (FN + PCL8) / 2
+        B16 = (FN + LATBASE) / 2
         ' Gaussian mean radius b/(1−e²sin²φ) at the mean latitude.
         J16 = V1 / (V2 - (X16 * ((Math.Sin(RADIANOS(B16))) ^ 2)))
         ' Elevation factor R/(R+h), e.g. 6,370,000/(6,370,000+1,000) ≈ 0.999843.
-        V1 = J16 / (J16 + PCE16)
+        V1 = J16 / (J16 + ALTBASE)
 
         ' Combined factor = point scale × elevation, e.g. 0.9996 × 0.999843 ≈ 0.999443.
         rBA = V1 * N16
@@ -189,7 +186,7 @@ Partial Public Class FormMEMORIAL
             T16 = (FR2 * LP - FR3 * Math.Pow(LP, 3) + FR1 * Math.Pow(LP, 5)) / 3600
         End If
 
-        PA_AM9 = rBA
+        FATOR = rBA
 
     End Sub
 
