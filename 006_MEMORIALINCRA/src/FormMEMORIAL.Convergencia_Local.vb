@@ -330,7 +330,7 @@ Partial Public Class FormMEMORIAL
     ''' </summary>
     Private Sub CALCULA_LOCAL()
 
-        Dim XI, XX, XPASTA As Integer
+        Dim XI, XX, XNPTDIST As Integer
         Dim XFUSO As Integer
         Dim XMC As String
         Dim XA, XB As Double
@@ -356,28 +356,28 @@ Partial Public Class FormMEMORIAL
         End If
         XFUSO = Val(ComboBox4.Text) * (-1)
 
-        Dim XAREAM2, XAREAHA As Double
+        Dim XAREATLM2, XAREATLHA As Double
         Dim XXBASE, XYBASE, XZBASE As Double
         XXBASE = 0
         XYBASE = 0
         XZBASE = 0
-        ' The last point repeats the first, so XPASTA counts distinct vertices. The centroid and
+        ' The last point repeats the first, so XNPTDIST counts distinct vertices. The centroid and
         ' side loops stop before the duplicate, while XI + 1 still reaches it for the closing
         ' side.
-        XPASTA = XNPT - 1
-        Dim XPERIMETRO As Double
+        XNPTDIST = XNPT - 1
+        Dim XPERIMETROTL As Double
 
-        For XI = 0 To XPASTA - 1
+        For XI = 0 To XNPTDIST - 1
             XXBASE = XXBASE + Val(XCOORDX(XI))
             XYBASE = XYBASE + Val(XCOORDY(XI))
             XZBASE = XZBASE + Val(XCOORDZ(XI))
         Next
         Dim XBASE As String = "BASE"
         Dim XAC, XOC, XZC, XMC_EL, XMC_EN, XNSMAX As Double
-        ' The base point is the mean of the distinct vertices; an XPASTA of 0 gives 0/0, NaN.
-        XAC = XXBASE / Val(XPASTA)
-        XOC = XYBASE / Val(XPASTA)
-        XZC = XZBASE / Val(XPASTA)
+        ' The base point is the mean of the distinct vertices; an XNPTDIST of 0 gives 0/0, NaN.
+        XAC = XXBASE / XNPTDIST
+        XOC = XYBASE / XNPTDIST
+        XZC = XZBASE / XNPTDIST
         ' Added to every local coordinate, so the base point itself maps to (150000, 250000).
         XMC_EL = 150000
         XMC_EN = 250000
@@ -400,8 +400,8 @@ Partial Public Class FormMEMORIAL
         Dim XTLX(9999) As Double
         Dim XTLY(9999) As Double
 
-        XPERIMETRO = 0
-        For XI = 0 To XPASTA - 1
+        XPERIMETROTL = 0
+        For XI = 0 To XNPTDIST - 1
             XN = XPONTO(XI)
             X1UTM = Val(XCOORDX(XI))
             Y1UTM = Val(XCOORDY(XI))
@@ -470,7 +470,7 @@ Partial Public Class FormMEMORIAL
             If NCDC = 4 Then XCOORDTLY(XI) = XTLY(XI).ToString("F4")
             XDIST_T = XDIST_UTM / XFATOR
             ' Perimeter sums the factor-divided local side lengths.
-            XPERIMETRO = XPERIMETRO + XDIST_T
+            XPERIMETROTL = XPERIMETROTL + XDIST_T
             If NCDD = 0 Then XDISTUTM(XI) = XDIST_UTM.ToString("F0")
             If NCDD = 1 Then XDISTUTM(XI) = XDIST_UTM.ToString("F1")
             If NCDD = 2 Then XDISTUTM(XI) = XDIST_UTM.ToString("F2")
@@ -484,27 +484,27 @@ Partial Public Class FormMEMORIAL
             XAZMUTM(XI) = FCDEGGMS(AZ_UTM, NCDA, "")
             XAZMTL(XI) = FCDEGGMS(AZ_U_TL, NCDA, "")
         Next
-        XPERILOCAL = XPERIMETRO.ToString("F3")
-        XTLX(XPASTA) = XTLX(0)
-        XTLY(XPASTA) = XTLY(0)
+        XPERILOCAL = XPERIMETROTL.ToString("F3")
+        XTLX(XNPTDIST) = XTLX(0)
+        XTLY(XNPTDIST) = XTLY(0)
         ' The closing entry is always written with three decimals, whatever NCDC is.
-        XCOORDTLX(XPASTA) = XTLX(0).ToString("F3")
-        XCOORDTLY(XPASTA) = XTLY(0).ToString("F3")
+        XCOORDTLX(XNPTDIST) = XTLX(0).ToString("F3")
+        XCOORDTLY(XNPTDIST) = XTLY(0).ToString("F3")
         XXBASE = 0
         XYBASE = 0
-        ' The loop runs one step past the closing vertex and reads index XPASTA + 1. That entry is
+        ' The loop runs one step past the closing vertex and reads index XNPTDIST + 1. That entry is
         ' still zero in the fresh arrays, so the step adds nothing. The 10000-element arrays
         ' therefore allow at most 9998 distinct vertices.
-        For XI = 0 To XPASTA
+        For XI = 0 To XNPTDIST
             XXBASE = XXBASE + XTLX(XI) * XTLY(XI + 1)
             XYBASE = XYBASE + XTLY(XI) * XTLX(XI + 1)
         Next
         ' Shoelace formula, half the absolute cross-sum. The square (0,0),(10,0),(10,10),(0,10)
         ' gives 100 m². The division by 10000 below gives hectares, e.g. 25000 m² is 2.5 ha.
-        XAREAM2 = Math.Abs((XXBASE - XYBASE) / 2 / 1)
-        XAREALOCM2 = XAREAM2.ToString("F5")
-        XAREAHA = Math.Abs((XXBASE - XYBASE) / 2 / 10000)
-        XAREALOCHA = XAREAHA.ToString("F5")
+        XAREATLM2 = Math.Abs((XXBASE - XYBASE) / 2)
+        XAREALOCM2 = XAREATLM2.ToString("F5")
+        XAREATLHA = Math.Abs((XXBASE - XYBASE) / 2 / 10000)
+        XAREALOCHA = XAREATLHA.ToString("F5")
 
     End Sub
 
