@@ -312,7 +312,7 @@ Partial Public Class FormMEMORIAL
         VLASEG_STR = Math.Abs(Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60))
         VLASEGC_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.00000")
         A_Str = VLAMIN_STR
-        B_Str = VLASEG_STR.ToString.PadLeft(2, "0")
+        B_Str = VLASEG_STR.PadLeft(2, "0")
         C_Str = Fix(Val(VLASEGC_STR)).ToString.PadLeft(2, "0")
         D_Str = Val(VLASEGC_STR).ToString
         D_Str = Fix((Val(D_Str) - Fix(Val(C_Str))) * 100000).ToString.PadLeft(5, "0")
@@ -321,7 +321,7 @@ Partial Public Class FormMEMORIAL
         VLOSEG_STR = Math.Abs(Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60))
         VLOSEGC_STR = Format(Math.Abs(((VLOCM_DEC - Fix(VLOCM_DEC)) * 60 - Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60)) * 60), "00.00000")
         E_Str = VLOMIN_STR
-        F_Str = VLOSEG_STR.ToString.PadLeft(2, "0")
+        F_Str = VLOSEG_STR.PadLeft(2, "0")
         G_Str = Fix(Val(VLOSEGC_STR)).ToString.PadLeft(2, "0")
         H_Str = Val(VLOSEGC_STR).ToString
         H_Str = Fix((Val(H_Str) - Fix(Val(G_Str))) * 100000).ToString.PadLeft(5, "0")

@@ -135,7 +135,7 @@ Partial Public Class FormMEMORIAL
         K_MEMREG.SetValue("X54", XFATORK, RegistryValueKind.String)
         K_MEMREG.SetValue("X55", XCONVER, RegistryValueKind.String)
         K_MEMREG.SetValue("X56", XDATUM, RegistryValueKind.String)
-        K_MEMREG.SetValue("X57", Val(IDATUM), RegistryValueKind.DWord)
+        K_MEMREG.SetValue("X57", IDATUM, RegistryValueKind.DWord)
 
 
         K_MEMREG.SetValue("X58", XFLAGC, RegistryValueKind.String)
