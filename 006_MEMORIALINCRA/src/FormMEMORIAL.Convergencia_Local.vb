@@ -41,17 +41,17 @@ Partial Public Class FormMEMORIAL
             XB = 6356752.31414
 
         End If
-        Dim XAEQ, XBEQ, XINV_F_EQ, XE2EQ As Double
+        Dim XAEQ, XBEQ, XEXCEQ, XE2EQ As Double
         XAEQ = XA
         XBEQ = XB
 
         ' This is the first eccentricity, sqrt(a² - b²)/a; XE2EQ is its square.
-        XINV_F_EQ = Math.Sqrt(Math.Pow(XAEQ, 2.0) - Math.Pow(XBEQ, 2.0)) / XAEQ
-        XE2EQ = Math.Pow(XINV_F_EQ, 2.0)
+        XEXCEQ = Math.Sqrt(Math.Pow(XAEQ, 2.0) - Math.Pow(XBEQ, 2.0)) / XAEQ
+        XE2EQ = Math.Pow(XEXCEQ, 2.0)
         Dim XEEQ, XFEQ, XGEQ, XHEQ As Double
         Dim XMEQ, XNEQQ, XPEQ, XQEQ, XREQ, XSEQ, XENEQ As Double
         Dim XEE, XE2EX, XE4EX, XE6EX, XE8EX, XE10EX As Double
-        XEE = XINV_F_EQ
+        XEE = XEXCEQ
         XE2EX = Math.Pow(XEE, 2.0)
         XE4EX = Math.Pow(XEE, 4.0)
         XE6EX = Math.Pow(XEE, 6.0)

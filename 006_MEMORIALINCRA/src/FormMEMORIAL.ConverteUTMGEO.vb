@@ -173,15 +173,15 @@ Partial Public Class FormMEMORIAL
         Dim minx As Integer
         Dim segx As Double
 
-        Dim DateTimeCD As String
-        Dim DateTimeCDM As String
+        Dim LATGMS As String
+        Dim LONGMS As String
 
         ' Example: -23.5125 gives -23, 30 and 45.00000 seconds.
         graus = CInt(Fix(Math.Abs(FIiGr))) * Math.Sign(FIiGr)
         minutos = CInt(Fix(Math.Abs(60 * (FIiGr - graus))))
         segundos = 3600 * (Math.Abs(FIiGr - graus) - minutos / 60)
 
-        DateTimeCD = graus & "°" & minutos & "'" & segundos.ToString("F5") & """"
+        LATGMS = graus & "°" & minutos & "'" & segundos.ToString("F5") & """"
 
         'Degree Minute Seconds
 
@@ -189,7 +189,7 @@ Partial Public Class FormMEMORIAL
         minx = CInt(Fix(Math.Abs(60 * (w1 - gx))))
         segx = 3600 * (Math.Abs(w1 - gx) - minx / 60)
 
-        DateTimeCDM = gx & "°" & minx & "'" & segx.ToString("F5") & """"
+        LONGMS = gx & "°" & minx & "'" & segx.ToString("F5") & """"
 
         'End of Degree minute Seconds
 

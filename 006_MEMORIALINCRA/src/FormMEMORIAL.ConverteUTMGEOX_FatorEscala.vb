@@ -14,7 +14,7 @@ Partial Public Class FormMEMORIAL
         Dim f As Double
         Dim Esferoide As Double
         Dim fator_achatamento As Double
-        Dim e_primeira_excentricidade As Double
+        Dim semi_eixo_menor As Double
         Dim e_segunda_excentricidade As Double
         Dim E0 As Double
         Dim E2 As Double
@@ -62,12 +62,12 @@ Partial Public Class FormMEMORIAL
         Dim COEF_XVII As Double
         Dim TERMO_XVII As Double
         Dim CONVERGENCIA As Double
-        Dim Ponto As Integer
+        Dim Meridiano As Integer
         b = Val(VUTMX)
         f = Val(VUTMY)
         ' Val returns a Double, and assigning it to an Integer rounds the meridian to a whole
         ' degree.
-        Ponto = Val(ComboBox4.Text) * 1
+        Meridiano = Val(ComboBox4.Text)
         ' Any IDATUM outside 0–3 leaves both values at 0. The divisions below then yield NaN
         ' instead of raising an error.
         If IDATUM = 0 Then Esferoide = 6378160
@@ -78,11 +78,11 @@ Partial Public Class FormMEMORIAL
         If IDATUM = 2 Then fator_achatamento = 298.257223563
         If IDATUM = 3 Then Esferoide = 6378137
         If IDATUM = 3 Then fator_achatamento = 298.257222101
-        ' Despite its name this is the semi-minor axis a·(1 − 1/f). E_1 is then the first
+        ' This is the semi-minor axis a·(1 − 1/f). E_1 is then the first
         ' eccentricity and e_segunda_excentricidade the second.
-        e_primeira_excentricidade = Esferoide * (1 - (1 / fator_achatamento))
-        E_1 = Sqrt(Esferoide ^ 2 - e_primeira_excentricidade ^ 2) / Esferoide
-        e_segunda_excentricidade = Sqrt(Esferoide ^ 2 - e_primeira_excentricidade ^ 2) / e_primeira_excentricidade
+        semi_eixo_menor = Esferoide * (1 - (1 / fator_achatamento))
+        E_1 = Sqrt(Esferoide ^ 2 - semi_eixo_menor ^ 2) / Esferoide
+        e_segunda_excentricidade = Sqrt(Esferoide ^ 2 - semi_eixo_menor ^ 2) / semi_eixo_menor
         E0 = 1.0 + 0.75 * (E_1 ^ 2) + 0.703125 * (E_1 ^ 4) + 0.68359375 * (E_1 ^ 6) + 0.67291259765625 * (E_1 ^ 8) + 0.6661834716796875 * (E_1 ^ 10)
         E2 = 0.75 * (E_1 ^ 2) + 0.9375 * (E_1 ^ 4) + 1.025390625 * (E_1 ^ 6) + 1.07666015625 * (E_1 ^ 8) + 1.1103057861328125 * (E_1 ^ 10)
         E4 = 0.234375 * (E_1 ^ 4) + 0.41015625 * (E_1 ^ 6) + 0.538330078125 * (E_1 ^ 8) + 0.63446044921875 * (E_1 ^ 10)
@@ -167,9 +167,9 @@ Partial Public Class FormMEMORIAL
         ' Longitudes are positive west here, so a point east of the central meridian (easting over
         ' 500 000) is subtracted.
         If b > 500000 Then
-            graus = (Ponto) - DELTA_LONG / 3600
+            graus = (Meridiano) - DELTA_LONG / 3600
         Else
-            graus = (Ponto) + DELTA_LONG / 3600
+            graus = (Meridiano) + DELTA_LONG / 3600
         End If
         ' Fix and Abs drop the sign, so the hemisphere is carried only by the W or S suffix.
         ' Seconds get three decimals, carry into the minutes when they round to 60, and have the
