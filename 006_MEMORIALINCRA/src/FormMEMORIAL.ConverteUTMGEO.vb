@@ -202,8 +202,8 @@ Partial Public Class FormMEMORIAL
 
         ' Longitude
 
-        m1 = Math.Abs(Fix(t1))
-        g1 = Math.Abs(Fix((t1 - Fix(t1)) * 60))
+        g1 = Math.Abs(Fix(t1))
+        m1 = Math.Abs(Fix((t1 - Fix(t1)) * 60))
         s1 = ""
         ' NCDG selects 0 to 4 decimals for the seconds, and any other value leaves s1 empty.
         If NCDG = 0 Then s1 = Format(Math.Abs((((t1 - Fix(t1)) * 60) - Fix((t1 - Fix(t1)) * 60)) * 60), "00")
@@ -212,13 +212,13 @@ Partial Public Class FormMEMORIAL
         If NCDG = 3 Then s1 = Format(Math.Abs((((t1 - Fix(t1)) * 60) - Fix((t1 - Fix(t1)) * 60)) * 60), "00.000")
         If NCDG = 4 Then s1 = Format(Math.Abs((((t1 - Fix(t1)) * 60) - Fix((t1 - Fix(t1)) * 60)) * 60), "00.0000")
         ' Seconds that round to 60 carry into the minutes, and 60 minutes into the degrees.
-        If Mid(s1, 1, 2) = "60" Then s1 = "00" & Mid(s1, 3) : g1 = g1 + 1
-        If g1 = "60" Then g1 = "0" : m1 = m1 + 1
+        If Mid(s1, 1, 2) = "60" Then s1 = "00" & Mid(s1, 3) : m1 = m1 + 1
+        If m1 = "60" Then m1 = "0" : g1 = g1 + 1
         ' The report always shows a comma as the decimal separator.
         s1 = Replace(s1, ".", ",")
 
-        VLO = m1 & "°" & g1 & "'" & s1 & """" & " W"
-        VLODEC = ("-") & m1 & "°" & g1 & "'" & s1 & """" & " "
+        VLO = g1 & "°" & m1 & "'" & s1 & """" & " W"
+        VLODEC = ("-") & g1 & "°" & m1 & "'" & s1 & """" & " "
         VLOCM = w1
         ' VLAD and VLACM hold decimal degrees, negative in the south.
         VLAD = FIiGr
@@ -229,24 +229,24 @@ Partial Public Class FormMEMORIAL
 
         ' latitude
 
-        m2 = Math.Abs(Fix(t2))
-        g2 = Math.Abs(Fix((t2 - Fix(t2)) * 60))
+        g2 = Math.Abs(Fix(t2))
+        m2 = Math.Abs(Fix((t2 - Fix(t2)) * 60))
         s3 = ""
         If NCDG = 0 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00")
         If NCDG = 1 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.0")
         If NCDG = 2 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.00")
         If NCDG = 3 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.000")
         If NCDG = 4 Then s3 = Format(Math.Abs((((t2 - Fix(t2)) * 60) - Fix((t2 - Fix(t2)) * 60)) * 60), "00.0000")
-        If Mid(s3, 1, 2) = "60" Then s3 = "00" & Mid(s3, 3) : g2 = g2 + 1
-        If g2 = "60" Then g2 = "0" : m2 = m2 + 1
+        If Mid(s3, 1, 2) = "60" Then s3 = "00" & Mid(s3, 3) : m2 = m2 + 1
+        If m2 = "60" Then m2 = "0" : g2 = g2 + 1
         s3 = Replace(s3, ".", ",")
 
 
-        VLA = m2 & "°" & g2 & "'" & s3 & """" & " " & ComboBox3.Text
+        VLA = g2 & "°" & m2 & "'" & s3 & """" & " " & ComboBox3.Text
         Dim newsinal As String = ""
         If t2 < 0 Then newsinal = "-"
         ' The "-" prefix appears only for negative latitudes.
-        VLADEC = (newsinal) & m2 & "°" & g2 & "'" & s3 & """" & " "
+        VLADEC = (newsinal) & g2 & "°" & m2 & "'" & s3 & """" & " "
         VLACM = FIiGr
 
     End Sub
