@@ -201,21 +201,18 @@ Partial Class FormMEMORIAL
 
     Private Sub CRTFTXT2()
         ' INICIO CRIACAO TXTEDITOR NO LUGAR DO RTF
-        Dim RTF, TXT As String
-        RTF = XARQRTF
-        TXT = XARQTXT
         Dim RTB As New RichTextBox
         Dim SB As New System.Text.StringBuilder
         ' LoadFile is outside the Try, so a failure to read the RTF leaves this method as an
         ' exception.
-        RTB.LoadFile(RTF, RichTextBoxStreamType.RichText)
+        RTB.LoadFile(XARQRTF, RichTextBoxStreamType.RichText)
         ' RichTextBox.Text separates lines with LF only, and the replace turns them into CRLF in
         ' the whole builder.
         SB.Append(RTB.Text).Replace(vbLf, vbCrLf)
         Try
             ' The StreamWriter overwrites any existing TXT file. A write error is only shown, not
             ' passed on.
-            Dim FILE As New System.IO.StreamWriter(TXT)
+            Dim FILE As New System.IO.StreamWriter(XARQTXT)
             FILE.Write(SB.ToString())
             FILE.Close()
             SB = Nothing

@@ -36,7 +36,6 @@ Partial Public Class FormMEMORIAL
         FileOpen(3, XARQDOC, OpenMode.Output)
         Dim X1, B1, B2, B3, B4 As String
         Dim H1, H2, H3, H4, H5, H6, H7 As String
-        Dim z As Object
         Dim I As Integer
         X1 = "                                              MEMORIAL DESCRITIVO"
         PrintLine(3, X1)
@@ -147,7 +146,7 @@ Partial Public Class FormMEMORIAL
         MsgBox("*** Memorial gravado em ==>" + " " & XARQDOC & "<==")
         ' With Wait = False, Shell returns the process ID at once instead of waiting for Notepad
         ' to close.
-        z = Shell("notepad.exe " & XARQDOC, AppWinStyle.MaximizedFocus, False)
+        Shell("notepad.exe " & XARQDOC, AppWinStyle.MaximizedFocus, False)
     End Sub
 
     Private Sub CMDBD_Click(sender As System.Object, e As System.EventArgs) Handles CMDBD.Click
