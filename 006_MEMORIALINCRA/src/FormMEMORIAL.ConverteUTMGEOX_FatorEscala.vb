@@ -294,8 +294,6 @@ Partial Public Class FormMEMORIAL
         Dim K_COS As Double
         Dim GAMABARRA_SINAL As Double
         Dim SINAL As String
-        Dim B As Boolean
-        Dim B2 As Boolean
         Dim A_Str As String
         Dim B_Str As String
         Dim C_Str As String
@@ -329,11 +327,9 @@ Partial Public Class FormMEMORIAL
         ' packed string is built with ".".
         LAT_2 = (Val(A_Str & "." & B_Str & C_Str & D_Str))
         LON_2 = (Val(E_Str & "." & F_Str & G_Str & H_Str))
-        B = True
         ' Longitude is always taken as west. Latitude turns negative only for "S"; any other
         ' ComboBox3 text leaves it north.
         LON_2 = LON_2 * -1
-        B2 = False
 
         If ComboBox3.Text = "N" Then
             LAT_2 = LAT_2

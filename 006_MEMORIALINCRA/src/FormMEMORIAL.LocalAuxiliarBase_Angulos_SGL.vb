@@ -122,11 +122,9 @@ Partial Public Class FormMEMORIAL
         Dim GG As Double, MM As Double, SS As Double
         Dim GGS As String, MMS As String, SSS As String
         Dim IGMS As String
-        Dim ANGDECT As Double
-        ANGDECT = ANGDEC
-        GG = Fix(ANGDECT)
-        MM = Fix((ANGDECT - GG) * 60)
-        SS = ((ANGDECT - GG) * 60 - MM) * 60
+        GG = Fix(ANGDEC)
+        MM = Fix((ANGDEC - GG) * 60)
+        SS = ((ANGDEC - GG) * 60 - MM) * 60
         GGS = Math.Abs(GG)
         MMS = Format(Math.Abs(MM), "00")
         SSS = ""
@@ -153,16 +151,16 @@ Partial Public Class FormMEMORIAL
             Case "LAT"
                 IGMS = "S"
                 ' Only values strictly above zero get N or E, so zero is labelled S or W.
-                If (ANGDECT > 0) Then IGMS = "N"
+                If (ANGDEC > 0) Then IGMS = "N"
                 FCDEGGMS = GGS + "°" & MMS & "'" & SSS & IGMS
             Case "LON"
                 IGMS = "W"
-                If (ANGDECT > 0) Then IGMS = "E"
+                If (ANGDEC > 0) Then IGMS = "E"
                 FCDEGGMS = GGS + "°" & MMS & "'" & SSS & IGMS
             Case Else
                 IGMS = ""
-                ' The sign comes from ANGDECT, not GG, so -0.5 still prints as -0°30'.
-                If (ANGDECT < 0) Then IGMS = "-"
+                ' The sign comes from ANGDEC, not GG, so -0.5 still prints as -0°30'.
+                If (ANGDEC < 0) Then IGMS = "-"
                 FCDEGGMS = IGMS + GGS + "°" & MMS & "'" & SSS
         End Select
     End Function
@@ -176,7 +174,6 @@ Partial Public Class FormMEMORIAL
         Dim XEAN As Double
         Dim XNAN As Double
         Dim AZM As Double
-        Dim XAZ As Double
 
         ' para o primeiro ponto não se calcula acimuth
         If II = 0 Then
@@ -190,11 +187,9 @@ Partial Public Class FormMEMORIAL
             ' = 1 give 450 + 45 + 180 = 675, which becomes 315. A zero dE divides to ±Infinity,
             ' giving 360 for due north and 180 for due south. Coincident points give NaN.
             If (XE - XEAN) < 0 Then
-                XAZ = 450
-                AZM = XAZ - GRAUS(Math.Atan((XN - XNAN) / (XE - XEAN))) + 180
+                AZM = 450 - GRAUS(Math.Atan((XN - XNAN) / (XE - XEAN))) + 180
             Else
-                XAZ = 450
-                AZM = XAZ - GRAUS(Math.Atan((XN - XNAN) / (XE - XEAN)))
+                AZM = 450 - GRAUS(Math.Atan((XN - XNAN) / (XE - XEAN)))
             End If
             ' AZM stays below 720, so one subtraction brings it to at most 360.
             If AZM > 360 Then AZM = AZM - 360
