@@ -14,7 +14,7 @@ Partial Public Class FormMEMORIAL
         Dim f As Double
         Dim Esferoide As Double
         Dim fator_achatamento As Double
-        Dim e_primeira_excentricidade As Double
+        Dim semi_eixo_menor As Double
         Dim e_segunda_excentricidade As Double
         Dim E0 As Double
         Dim E2 As Double
@@ -62,12 +62,12 @@ Partial Public Class FormMEMORIAL
         Dim COEF_XVII As Double
         Dim TERMO_XVII As Double
         Dim CONVERGENCIA As Double
-        Dim Ponto As Integer
+        Dim Meridiano As Integer
         b = Val(VUTMX)
         f = Val(VUTMY)
         ' Val returns a Double, and assigning it to an Integer rounds the meridian to a whole
         ' degree.
-        Ponto = Val(ComboBox4.Text) * 1
+        Meridiano = Val(ComboBox4.Text)
         ' Any IDATUM outside 0–3 leaves both values at 0. The divisions below then yield NaN
         ' instead of raising an error.
         If IDATUM = 0 Then Esferoide = 6378160
@@ -78,11 +78,11 @@ Partial Public Class FormMEMORIAL
         If IDATUM = 2 Then fator_achatamento = 298.257223563
         If IDATUM = 3 Then Esferoide = 6378137
         If IDATUM = 3 Then fator_achatamento = 298.257222101
-        ' Despite its name this is the semi-minor axis a·(1 − 1/f). E_1 is then the first
+        ' This is the semi-minor axis a·(1 − 1/f). E_1 is then the first
         ' eccentricity and e_segunda_excentricidade the second.
-        e_primeira_excentricidade = Esferoide * (1 - (1 / fator_achatamento))
-        E_1 = Sqrt(Esferoide ^ 2 - e_primeira_excentricidade ^ 2) / Esferoide
-        e_segunda_excentricidade = Sqrt(Esferoide ^ 2 - e_primeira_excentricidade ^ 2) / e_primeira_excentricidade
+        semi_eixo_menor = Esferoide * (1 - (1 / fator_achatamento))
+        E_1 = Sqrt(Esferoide ^ 2 - semi_eixo_menor ^ 2) / Esferoide
+        e_segunda_excentricidade = Sqrt(Esferoide ^ 2 - semi_eixo_menor ^ 2) / semi_eixo_menor
         E0 = 1.0 + 0.75 * (E_1 ^ 2) + 0.703125 * (E_1 ^ 4) + 0.68359375 * (E_1 ^ 6) + 0.67291259765625 * (E_1 ^ 8) + 0.6661834716796875 * (E_1 ^ 10)
         E2 = 0.75 * (E_1 ^ 2) + 0.9375 * (E_1 ^ 4) + 1.025390625 * (E_1 ^ 6) + 1.07666015625 * (E_1 ^ 8) + 1.1103057861328125 * (E_1 ^ 10)
         E4 = 0.234375 * (E_1 ^ 4) + 0.41015625 * (E_1 ^ 6) + 0.538330078125 * (E_1 ^ 8) + 0.63446044921875 * (E_1 ^ 10)
@@ -167,9 +167,9 @@ Partial Public Class FormMEMORIAL
         ' Longitudes are positive west here, so a point east of the central meridian (easting over
         ' 500 000) is subtracted.
         If b > 500000 Then
-            graus = (Ponto) - DELTA_LONG / 3600
+            graus = (Meridiano) - DELTA_LONG / 3600
         Else
-            graus = (Ponto) + DELTA_LONG / 3600
+            graus = (Meridiano) + DELTA_LONG / 3600
         End If
         ' Fix and Abs drop the sign, so the hemisphere is carried only by the W or S suffix.
         ' Seconds get three decimals, carry into the minutes when they round to 60, and have the
@@ -294,8 +294,6 @@ Partial Public Class FormMEMORIAL
         Dim K_COS As Double
         Dim GAMABARRA_SINAL As Double
         Dim SINAL As String
-        Dim B As Boolean
-        Dim B2 As Boolean
         Dim A_Str As String
         Dim B_Str As String
         Dim C_Str As String
@@ -312,7 +310,7 @@ Partial Public Class FormMEMORIAL
         VLASEG_STR = Math.Abs(Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60))
         VLASEGC_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.00000")
         A_Str = VLAMIN_STR
-        B_Str = VLASEG_STR.ToString.PadLeft(2, "0")
+        B_Str = VLASEG_STR.PadLeft(2, "0")
         C_Str = Fix(Val(VLASEGC_STR)).ToString.PadLeft(2, "0")
         D_Str = Val(VLASEGC_STR).ToString
         D_Str = Fix((Val(D_Str) - Fix(Val(C_Str))) * 100000).ToString.PadLeft(5, "0")
@@ -321,7 +319,7 @@ Partial Public Class FormMEMORIAL
         VLOSEG_STR = Math.Abs(Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60))
         VLOSEGC_STR = Format(Math.Abs(((VLOCM_DEC - Fix(VLOCM_DEC)) * 60 - Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60)) * 60), "00.00000")
         E_Str = VLOMIN_STR
-        F_Str = VLOSEG_STR.ToString.PadLeft(2, "0")
+        F_Str = VLOSEG_STR.PadLeft(2, "0")
         G_Str = Fix(Val(VLOSEGC_STR)).ToString.PadLeft(2, "0")
         H_Str = Val(VLOSEGC_STR).ToString
         H_Str = Fix((Val(H_Str) - Fix(Val(G_Str))) * 100000).ToString.PadLeft(5, "0")
@@ -329,11 +327,9 @@ Partial Public Class FormMEMORIAL
         ' packed string is built with ".".
         LAT_2 = (Val(A_Str & "." & B_Str & C_Str & D_Str))
         LON_2 = (Val(E_Str & "." & F_Str & G_Str & H_Str))
-        B = True
         ' Longitude is always taken as west. Latitude turns negative only for "S"; any other
         ' ComboBox3 text leaves it north.
         LON_2 = LON_2 * -1
-        B2 = False
 
         If ComboBox3.Text = "N" Then
             LAT_2 = LAT_2
