@@ -278,13 +278,13 @@ Partial Public Class FormMEMORIAL
     End Sub
     Private Sub CALCULA_CONVERGENCIA_FATORDEESCALA()
         Dim VLACM_DEC As Double
+        Dim VLAGRA_STR As String
         Dim VLAMIN_STR As String
         Dim VLASEG_STR As String
-        Dim VLASEGC_STR As String
         Dim VLOCM_DEC As Double
+        Dim VLOGRA_STR As String
         Dim VLOMIN_STR As String
         Dim VLOSEG_STR As String
-        Dim VLOSEGC_STR As String
         Dim IGRA As Integer
         Dim LONCMC1(12) As Double
         Dim LAT_2 As Double
@@ -306,22 +306,22 @@ Partial Public Class FormMEMORIAL
         ' unpacked again below. Example: 23.5 becomes "23" & "." & "30" & "00" & "00000", Val
         ' gives 23.3, and the unpacking restores 23.5.
         VLACM_DEC = VLACM
-        VLAMIN_STR = Math.Abs(Fix(VLACM_DEC))
-        VLASEG_STR = Math.Abs(Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60))
-        VLASEGC_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.00000")
-        A_Str = VLAMIN_STR
-        B_Str = VLASEG_STR.PadLeft(2, "0")
-        C_Str = Fix(Val(VLASEGC_STR)).ToString.PadLeft(2, "0")
-        D_Str = Val(VLASEGC_STR).ToString
+        VLAGRA_STR = Math.Abs(Fix(VLACM_DEC))
+        VLAMIN_STR = Math.Abs(Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60))
+        VLASEG_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.00000")
+        A_Str = VLAGRA_STR
+        B_Str = VLAMIN_STR.PadLeft(2, "0")
+        C_Str = Fix(Val(VLASEG_STR)).ToString.PadLeft(2, "0")
+        D_Str = Val(VLASEG_STR).ToString
         D_Str = Fix((Val(D_Str) - Fix(Val(C_Str))) * 100000).ToString.PadLeft(5, "0")
         VLOCM_DEC = VLOCM
-        VLOMIN_STR = Math.Abs(Fix(VLOCM_DEC))
-        VLOSEG_STR = Math.Abs(Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60))
-        VLOSEGC_STR = Format(Math.Abs(((VLOCM_DEC - Fix(VLOCM_DEC)) * 60 - Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60)) * 60), "00.00000")
-        E_Str = VLOMIN_STR
-        F_Str = VLOSEG_STR.PadLeft(2, "0")
-        G_Str = Fix(Val(VLOSEGC_STR)).ToString.PadLeft(2, "0")
-        H_Str = Val(VLOSEGC_STR).ToString
+        VLOGRA_STR = Math.Abs(Fix(VLOCM_DEC))
+        VLOMIN_STR = Math.Abs(Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60))
+        VLOSEG_STR = Format(Math.Abs(((VLOCM_DEC - Fix(VLOCM_DEC)) * 60 - Fix((VLOCM_DEC - Fix(VLOCM_DEC)) * 60)) * 60), "00.00000")
+        E_Str = VLOGRA_STR
+        F_Str = VLOMIN_STR.PadLeft(2, "0")
+        G_Str = Fix(Val(VLOSEG_STR)).ToString.PadLeft(2, "0")
+        H_Str = Val(VLOSEG_STR).ToString
         H_Str = Fix((Val(H_Str) - Fix(Val(G_Str))) * 100000).ToString.PadLeft(5, "0")
         ' Val reads only "." as the decimal separator, whatever the culture, which is why the
         ' packed string is built with ".".
@@ -396,14 +396,14 @@ Partial Public Class FormMEMORIAL
         End If
 
         VLACM_DEC = GAMABARRA_SINAL
-        VLAMIN_STR = Math.Abs(Fix(VLACM_DEC))
-        VLASEG_STR = Math.Abs(Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60))
+        VLAGRA_STR = Math.Abs(Fix(VLACM_DEC))
+        VLAMIN_STR = Math.Abs(Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60))
         ' Unlike VLO and VLA, the decimal separator here is left as the current culture formats
         ' it.
-        VLASEGC_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.000")
-        If Mid(VLASEGC_STR, 1, 2) = "60" Then VLASEGC_STR = "00" & Mid(VLASEGC_STR, 3) : VLASEG_STR = VLASEG_STR + 1
-        If VLASEG_STR = "60" Then VLASEG_STR = "0" : VLAMIN_STR = VLAMIN_STR + 1
-        VCM = SINAL & VLAMIN_STR & "°" & VLASEG_STR & "'" & VLASEGC_STR & Chr(34) & " "
+        VLASEG_STR = Format(Math.Abs(((VLACM_DEC - Fix(VLACM_DEC)) * 60 - Fix((VLACM_DEC - Fix(VLACM_DEC)) * 60)) * 60), "00.000")
+        If Mid(VLASEG_STR, 1, 2) = "60" Then VLASEG_STR = "00" & Mid(VLASEG_STR, 3) : VLAMIN_STR = VLAMIN_STR + 1
+        If VLAMIN_STR = "60" Then VLAMIN_STR = "0" : VLAGRA_STR = VLAGRA_STR + 1
+        VCM = SINAL & VLAGRA_STR & "°" & VLAMIN_STR & "'" & VLASEG_STR & Chr(34) & " "
         VFATORESCALA = Format(LONCMC1(7), "#0.00000000")
     End Sub
 End Class
