@@ -13,7 +13,7 @@ Partial Public Class FormMEMORIAL
         Ynro = Val(Val(VUTMY).ToString("F" & NCDC, System.Globalization.CultureInfo.CreateSpecificCulture("en-US")))
         zonalon0 = Val(ComboBox4.Text)
 
-        Dim a As Double, e As Double, f As Double, Ec As Double, FE As Double
+        Dim a As Double, b As Double, Ec As Double, FE As Double
         Dim ns As Double, k0 As Double, ku As Double, n As Double, ra0 As Double
 
         Dim B1 As Double, B2 As Double, B3 As Double, B4 As Double, B5 As Double, B6 As Double, B7 As Double
@@ -39,34 +39,32 @@ Partial Public Class FormMEMORIAL
         If ComboBox3.Text = "N" Then d = 1
         If ComboBox3.Text = "S" Then d = -1
 
-        ' a is the equatorial radius and e the polar radius in metres. IDATUM is expected to be 0
+        ' a is the equatorial radius and b the polar radius in metres. IDATUM is expected to be 0
         ' to 3.
         If IDATUM = 0 Then
             a = 6378160
-            e = 6356774.71919531
+            b = 6356774.71919531
         End If
         If IDATUM = 1 Then
             a = 6378388
-            e = 6356911.94612795
+            b = 6356911.94612795
         End If
         If IDATUM = 2 Then
             a = 6378137
-            e = 6356752.31424518
+            b = 6356752.31424518
         End If
         If IDATUM = 3 Then
             a = 6378137
-            e = 6356752.31414036
+            b = 6356752.31414036
         End If
 
-        ' f is the first eccentricity, not the flattening. Ec holds the same value for the later
-        ' iterations.
-        f = Math.Sqrt(1 - ((e / a) ^ 2))
-        Ec = f
+        ' Ec is the first eccentricity.
+        Ec = Math.Sqrt(1 - ((b / a) ^ 2))
         k0 = 0.9996
         ku = k0
-        ns = (1 - Math.Sqrt(1 - (f * f))) / (1 + Math.Sqrt(1 - (f * f)))
+        ns = (1 - Math.Sqrt(1 - (Ec * Ec))) / (1 + Math.Sqrt(1 - (Ec * Ec)))
         FE = 500000
-        n = (a - e) / (a + e)
+        n = (a - b) / (a + b)
         ' Rectifying radius, A = a/(1+n)·(series in n²), with n the third flattening.
         ra0 = (a / (1 + n)) * (1 + (1 / 4) * n ^ 2 + (1 / 64) * n ^ 4 + (1 / 256) * n ^ 6 + (25 / 16384) * n ^ 8 + (49 / 65536) * n ^ 10)
 
@@ -104,9 +102,9 @@ Partial Public Class FormMEMORIAL
         ' Newton steps solve for the tangent of the geodetic latitude from Fl. The loop runs
         ' exactly seven times, with no convergence test, and each step starts from the previous
         ' estimate.
-        dFu = ModXSGL.Sinh(f * ATanH(f * FioFI / Math.Sqrt(1 + (FioFI ^ 2))))
+        dFu = ModXSGL.Sinh(Ec * ATanH(Ec * FioFI / Math.Sqrt(1 + (FioFI ^ 2))))
         FII = FioFI * Math.Sqrt(1 + (dFu ^ 2)) - dFu * Math.Sqrt(1 + (FioFI ^ 2)) - Fl
-        dFII = (Math.Sqrt((1 + (dFu ^ 2)) * (1 + (FioFI ^ 2))) - (dFu * FioFI)) * (1 - (f ^ 2)) * Math.Sqrt(1 + (FioFI ^ 2)) / (1 + (1 - (f ^ 2)) * (FioFI ^ 2))
+        dFII = (Math.Sqrt((1 + (dFu ^ 2)) * (1 + (FioFI ^ 2))) - (dFu * FioFI)) * (1 - (Ec ^ 2)) * Math.Sqrt(1 + (FioFI ^ 2)) / (1 + (1 - (Ec ^ 2)) * (FioFI ^ 2))
 
         'Second
         FI1 = (FioFI - (FII / dFII))
